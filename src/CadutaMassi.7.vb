@@ -241,20 +241,20 @@ Partial Public Class CadutaMassi
 
             Case 3
                 If e.ValoreNumeroNuovo < 0 Then e.ConsentiModifica = False : Return
-                cm_for_mx(e.IRig) = e.ValoreNumeroNuovo
+                cm_for_mx(e.IRig) = e.ValoreNumeroNuovo / 100.0
                 e.ConsentiModifica = True
             Case 4
                 If e.ValoreNumeroNuovo < 0 Then e.ConsentiModifica = False : Return
-                cm_for_mx_sdev(e.IRig) = e.ValoreNumeroNuovo
+                cm_for_mx_sdev(e.IRig) = e.ValoreNumeroNuovo / 100.0
                 e.ConsentiModifica = True
 
             Case 5
                 If e.ValoreNumeroNuovo < 0 Then e.ConsentiModifica = False : Return
-                cm_for_my(e.IRig) = e.ValoreNumeroNuovo
+                cm_for_my(e.IRig) = e.ValoreNumeroNuovo / 100.0
                 e.ConsentiModifica = True
             Case 6
                 If e.ValoreNumeroNuovo < 0 Then e.ConsentiModifica = False : Return
-                cm_for_my_sdev(e.IRig) = e.ValoreNumeroNuovo
+                cm_for_my_sdev(e.IRig) = e.ValoreNumeroNuovo / 100.0
                 e.ConsentiModifica = True
 
             Case 7

@@ -327,12 +327,12 @@ Partial Public Class CadutaMassi
             cm_bar_X1(cm_bar_num) = cm_bar_X1(cm_bar_num - 1) + dx
             cm_bar_Z1(cm_bar_num) = cm_bar_Z1(cm_bar_num - 1)
         Else
-            ' The first barrier is placed 100 left of the profile point at index cm_vrs_VertNum,
-            ' rising 300 in Z from it.
-            cm_bar_X0(cm_bar_num) = cm_vrs_VertX(cm_vrs_VertNum) - 100
-            cm_bar_Z0(cm_bar_num) = cm_vrs_VertZ(cm_vrs_VertNum)
-            cm_bar_X1(cm_bar_num) = cm_vrs_VertX(cm_vrs_VertNum) - 100
-            cm_bar_Z1(cm_bar_num) = cm_vrs_VertZ(cm_vrs_VertNum) + 300
+            ' The first barrier is placed 100 left of the last profile point, rising 300 in Z
+            ' from it.
+            cm_bar_X0(cm_bar_num) = cm_vrs_VertX(cm_vrs_VertNum - 1) - 100
+            cm_bar_Z0(cm_bar_num) = cm_vrs_VertZ(cm_vrs_VertNum - 1)
+            cm_bar_X1(cm_bar_num) = cm_vrs_VertX(cm_vrs_VertNum - 1) - 100
+            cm_bar_Z1(cm_bar_num) = cm_vrs_VertZ(cm_vrs_VertNum - 1) + 300
         End If
         ' The description uses the index before the count is raised, so the first barrier is
         ' "barriera 0".

@@ -2054,18 +2054,18 @@ Public Module Module1_grc
 
         If f3_ok Then
 
-            incgeb = inclGiunto * Math.PI / 180 - inclVers * Math.PI / 180
+            incgeb = inclGiunto - inclVers
 
             If incgeb > 10 Then
                 F3 = 0
                 roma_F3_txt = "Molto favorevole (inclinazione giunti > 10°)"
-            ElseIf incgeb <= 10 And F3 > 0 Then
+            ElseIf incgeb <= 10 And incgeb > 0 Then
                 F3 = -5
                 roma_F3_txt = "Favorevole (inclinazione giunti 10° ~ 0°)"
             ElseIf incgeb = 0 Then
                 F3 = -7
                 roma_F3_txt = "Discreto (inclinazione giunti  0°)"
-            ElseIf incgeb < 0 And F3 > -10 Then
+            ElseIf incgeb < 0 And incgeb > -10 Then
                 F3 = -50
                 roma_F3_txt = "Sfavorevole (inclinazione giunti  0° ~ -10°)"
             ElseIf incgeb < -10 Then

@@ -1093,7 +1093,7 @@ Module ModuleCadutaMAssi
       md.Barriera(md.NumeroBarriere - 1).Nome = cm_bar_desc(ibar)
       If cm_bar_tipo = 0 Then
         md.Barriera(md.NumeroBarriere - 1).Tipologia.Tipo = GeoCadutaMassi2D.TipoBarriera.CateneFlessibili
-      ElseIf cm_bar_tipo = 0 Then
+      ElseIf cm_bar_tipo = 1 Then
         md.Barriera(md.NumeroBarriere - 1).Tipologia.Tipo = GeoCadutaMassi2D.TipoBarriera.CateneRigide
       Else
         md.Barriera(md.NumeroBarriere - 1).Tipologia.Tipo = GeoCadutaMassi2D.TipoBarriera.RilevatoConTerreno

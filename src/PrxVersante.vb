@@ -65,7 +65,7 @@ Friend Class PrxVersante
             x0 = Math.Min(x0, cm_vrs_VertX(m_p.NumVertici - 1))
             '
             ' lo prolungo se necessario
-            x0 = Math.Max(x0, cm_vrs_VertX(i))
+            x0 = Math.Max(x0, cm_vrs_VertX(0))
             '
             ' calcolo la quota
             z0 = ZBarrieraDaX(i, x0, x1)

@@ -24,7 +24,8 @@ End Module
 
 ''' <summary>
 ''' Answers the program's modal windows as a user would, from a timer that ticks inside their modal loop: a file dialog
-''' gets the given path (or is cancelled when it is Nothing), a message box is closed and its text noted.
+''' gets the given path (or is cancelled when it is Nothing), the colour dialog gets Colore (or is cancelled when it is
+''' Nothing), any other window (a message box) is closed and its caption noted.
 ''' </summary>
 Friend Class Utente
     Implements IDisposable
@@ -33,6 +34,7 @@ Friend Class Utente
     Private ReadOnly m_percorsi As New Queue(Of String)
     Public ReadOnly Messaggi As New List(Of String)
     Public ReadOnly Finestre As New List(Of String)
+    Public Colore As Color? = Nothing
 
     ''' <param name="percorsi">The answers to the file dialogs, in order; Nothing cancels one.</param>
     Public Sub New(ParamArray percorsi As String())
@@ -49,7 +51,14 @@ Friend Class Utente
             Finestre.Add(f.GetType().Name)
             Dim pulsanti = f.Controls.OfType(Of Button)().ToList()
             Dim conferma = pulsanti.FirstOrDefault(Function(b) b.Text = "Save" OrElse b.Text = "Open")
-            If conferma IsNot Nothing Then
+            If TypeOf f Is FrmColore Then
+                If Colore.HasValue Then
+                    CType(f, FrmColore).ColColore = Colore.Value
+                    CType(f.AcceptButton, Button).PerformClick()
+                Else
+                    f.Close()
+                End If
+            ElseIf conferma IsNot Nothing Then
                 Dim percorso As String = If(m_percorsi.Count > 0, m_percorsi.Dequeue(), Nothing)
                 If percorso Is Nothing Then
                     pulsanti.First(Function(b) b.Text = "Cancel").PerformClick()
@@ -58,7 +67,7 @@ Friend Class Utente
                     conferma.PerformClick()
                 End If
             Else
-                Messaggi.Add(String.Join(" ", f.Controls.OfType(Of Label)().Select(Function(l) l.Text)) & f.Text)
+                Messaggi.Add(f.Text)
                 f.Close()
             End If
         Next

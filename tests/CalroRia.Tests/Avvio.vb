@@ -47,7 +47,8 @@ Friend Class Utente
 
     Private Sub Rispondi(sender As Object, e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If Not f.Modal Then Continue For
+            ' The progress window of the analysis closes by itself.
+            If Not f.Modal OrElse TypeOf f Is FrmMsgEsecuzioneBgt Then Continue For
             Finestre.Add(f.GetType().Name)
             Dim pulsanti = f.Controls.OfType(Of Button)().ToList()
             Dim conferma = pulsanti.FirstOrDefault(Function(b) b.Text = "Save" OrElse b.Text = "Open")

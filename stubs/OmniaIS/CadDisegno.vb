@@ -210,18 +210,11 @@ Namespace OmniaIS
         End Sub
 
         Public Sub AggiungiPolilinea(pol As G2dPolilinea, livello As String, colore As Color, Optional stileTratto As Integer = -1) Implements ICadDisegno.AggiungiPolilinea
-            Dim pts(pol.NumVertici - 1) As G2dPunto
-            For i As Integer = 0 To pol.NumVertici - 1
-                pts(i) = pol.Vertice(i)
-            Next
-            m_livelli.Destinazione(livello).Oggetti.Add(New CadOggLinea(pts, False, colore, m_stili.IndiceTratto(stileTratto), -1))
+            m_livelli.Destinazione(livello).Oggetti.Add(New CadOggLinea(pol.Punti(), False, colore, m_stili.IndiceTratto(stileTratto), -1))
         End Sub
 
         Public Sub AggiungiPoligono(pol As G2dPoligono, livello As String, colore As Color, Optional stileTratto As Integer = -1, Optional stileRetino As Integer = -1) Implements ICadDisegno.AggiungiPoligono
-            Dim pts As New List(Of G2dPunto)
-            For i As Integer = 0 To pol.NumVertici - 1
-                pts.Add(pol.Vertice(i))
-            Next
+            Dim pts As New List(Of G2dPunto)(pol.Punti())
             ' a repeated first vertex only closes the outline, which is closed anyway
             If pts.Count > 1 AndAlso pts(0).x = pts(pts.Count - 1).x AndAlso pts(0).y = pts(pts.Count - 1).y Then pts.RemoveAt(pts.Count - 1)
             m_livelli.Destinazione(livello).Oggetti.Add(New CadOggLinea(pts.ToArray(), True, colore, m_stili.IndiceTratto(stileTratto), m_stili.IndiceRetino(stileRetino)))

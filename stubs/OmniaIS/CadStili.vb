@@ -153,14 +153,50 @@ Namespace OmniaIS
     ''' dimension text 1 unit high). Styles are found by index (Indice) or by name.
     ''' </summary>
     Public Class CadInsStili
-        Private ReadOnly m_tratti As New List(Of CadStileTratto)
-        Private ReadOnly m_testi As New List(Of CadStileTesto)
-        Private ReadOnly m_retini As New List(Of CadStileRetino)
-        Private ReadOnly m_quote As New List(Of CadStileQuota)
-        Private m_attTratto As Integer
-        Private m_attTesto As Integer
-        Private m_attRetino As Integer
-        Private m_attQuota As Integer
+        Private ReadOnly m_tratti As New ElencoStili(Of CadStileTratto)
+        Private ReadOnly m_testi As New ElencoStili(Of CadStileTesto)
+        Private ReadOnly m_retini As New ElencoStili(Of CadStileRetino)
+        Private ReadOnly m_quote As New ElencoStili(Of CadStileQuota)
+
+        ''' <summary>The styles of one kind and the index of the active one.</summary>
+        Private Class ElencoStili(Of T As CadStile)
+            Private ReadOnly m_lista As New List(Of T)
+            Private m_attivo As Integer
+
+            ''' <summary>Leaves only s0, at index 0 and active.</summary>
+            Friend Sub Svuota(s0 As T)
+                m_lista.Clear()
+                Aggiungi(s0, "", True)
+            End Sub
+
+            Friend Function Aggiungi(s As T, nome As String, attiva As Boolean) As T
+                s.Registra(m_lista.Count, nome)
+                m_lista.Add(s)
+                If attiva Then m_attivo = s.Indice
+                Return s
+            End Function
+
+            Friend Sub Attiva(indice As Integer)
+                If indice < 0 OrElse indice >= m_lista.Count Then Throw New ArgumentOutOfRangeException(NameOf(indice))
+                m_attivo = indice
+            End Sub
+
+            Friend Function Trova(nome As String) As T
+                For Each s As T In m_lista
+                    If String.Equals(s.Nome, nome, StringComparison.OrdinalIgnoreCase) Then Return s
+                Next
+                Return Nothing
+            End Function
+
+            Friend Function Indice(i As Integer) As Integer
+                Return If(i < 0, m_attivo, i)
+            End Function
+
+            Friend Function Stile(i As Integer) As T
+                i = Indice(i)
+                Return If(i < m_lista.Count, m_lista(i), m_lista(0))
+            End Function
+        End Class
 
         Friend Sub New()
             Svuota()
@@ -168,38 +204,14 @@ Namespace OmniaIS
 
         ''' <summary>Removes every style and puts back the four styles at index 0, all active.</summary>
         Friend Sub Svuota()
-            m_tratti.Clear()
-            m_testi.Clear()
-            m_retini.Clear()
-            m_quote.Clear()
-            Aggiungi(m_tratti, New CadStileTratto, "")
-            Aggiungi(m_testi, New CadStileTesto, "")
-            Dim r As New CadStileRetino
-            r.UsaRiempimento = True
-            Aggiungi(m_retini, r, "")
-            Aggiungi(m_quote, New CadStileQuota, "")
-            m_attTratto = 0
-            m_attTesto = 0
-            m_attRetino = 0
-            m_attQuota = 0
+            m_tratti.Svuota(New CadStileTratto)
+            m_testi.Svuota(New CadStileTesto)
+            m_retini.Svuota(New CadStileRetino With {.UsaRiempimento = True})
+            m_quote.Svuota(New CadStileQuota)
         End Sub
 
-        Private Shared Function Aggiungi(Of T As CadStile)(lista As List(Of T), s As T, nome As String) As T
-            s.Registra(lista.Count, nome)
-            lista.Add(s)
-            Return s
-        End Function
-
-        Private Shared Function Trova(Of T As CadStile)(lista As List(Of T), nome As String) As T
-            For Each s As T In lista
-                If String.Equals(s.Nome, nome, StringComparison.OrdinalIgnoreCase) Then Return s
-            Next
-            Return Nothing
-        End Function
-
         Public Sub AttivaStileTratto(indice As Integer)
-            If indice < 0 OrElse indice >= m_tratti.Count Then Throw New ArgumentOutOfRangeException(NameOf(indice))
-            m_attTratto = indice
+            m_tratti.Attiva(indice)
         End Sub
 
         Public Function AggiungiStileTratto(spessore As Single, attiva As Boolean) As CadStileTratto
@@ -209,9 +221,7 @@ Namespace OmniaIS
         Public Function AggiungiStileTratto(nome As String, spessore As Single, attiva As Boolean) As CadStileTratto
             Dim s As New CadStileTratto
             s.Tratto.Spessore = spessore
-            Aggiungi(m_tratti, s, nome)
-            If attiva Then m_attTratto = s.Indice
-            Return s
+            Return m_tratti.Aggiungi(s, nome, attiva)
         End Function
 
         Public Function AggiungiStileTesto(altezza As Single, font As String, attiva As Boolean) As CadStileTesto
@@ -222,9 +232,7 @@ Namespace OmniaIS
             Dim s As New CadStileTesto
             s.Testo.Altezza = altezza
             s.Testo.NomeFont = font
-            Aggiungi(m_testi, s, nome)
-            If attiva Then m_attTesto = s.Indice
-            Return s
+            Return m_testi.Aggiungi(s, nome, attiva)
         End Function
 
         Public Function AggiungiStileRetino(attiva As Boolean) As CadStileRetino
@@ -232,82 +240,73 @@ Namespace OmniaIS
         End Function
 
         Public Function AggiungiStileRetino(nome As String, attiva As Boolean) As CadStileRetino
-            Dim s As New CadStileRetino
-            Aggiungi(m_retini, s, nome)
-            If attiva Then m_attRetino = s.Indice
-            Return s
+            Return m_retini.Aggiungi(New CadStileRetino, nome, attiva)
         End Function
 
         Public Function AggiungiStileQuota(altezza As Single, font As String, attiva As Boolean) As CadStileQuota
             Dim s As New CadStileQuota
             s.Testo.Altezza = altezza
             s.Testo.NomeFont = font
-            Aggiungi(m_quote, s, "")
-            If attiva Then m_attQuota = s.Indice
-            Return s
+            Return m_quote.Aggiungi(s, "", attiva)
         End Function
 
         Public Function ContieneStileTratto(nome As String) As Boolean
-            Return Trova(m_tratti, nome) IsNot Nothing
+            Return m_tratti.Trova(nome) IsNot Nothing
         End Function
 
         Public Function ContieneStileTesto(nome As String) As Boolean
-            Return Trova(m_testi, nome) IsNot Nothing
+            Return m_testi.Trova(nome) IsNot Nothing
         End Function
 
         Public Function ContieneStileRetino(nome As String) As Boolean
-            Return Trova(m_retini, nome) IsNot Nothing
+            Return m_retini.Trova(nome) IsNot Nothing
         End Function
 
         ''' <summary>The line style with that name, or Nothing.</summary>
         Public Function StileTratto(nome As String) As CadStileTratto
-            Return Trova(m_tratti, nome)
+            Return m_tratti.Trova(nome)
         End Function
 
         Public Function StileTesto(nome As String) As CadStileTesto
-            Return Trova(m_testi, nome)
+            Return m_testi.Trova(nome)
         End Function
 
         Public Function StileRetino(nome As String) As CadStileRetino
-            Return Trova(m_retini, nome)
+            Return m_retini.Trova(nome)
         End Function
 
         ' --- used by the drawing: an index of -1 means the active style; an index that does not exist means style 0
 
         Friend Function IndiceTratto(indice As Integer) As Integer
-            Return If(indice < 0, m_attTratto, indice)
+            Return m_tratti.Indice(indice)
         End Function
 
         Friend Function IndiceTesto(indice As Integer) As Integer
-            Return If(indice < 0, m_attTesto, indice)
+            Return m_testi.Indice(indice)
         End Function
 
         Friend Function IndiceRetino(indice As Integer) As Integer
-            Return If(indice < 0, m_attRetino, indice)
+            Return m_retini.Indice(indice)
         End Function
 
         Friend Function IndiceQuota(indice As Integer) As Integer
-            Return If(indice < 0, m_attQuota, indice)
+            Return m_quote.Indice(indice)
         End Function
 
         Friend Function Tratto(indice As Integer) As CadStileTratto
-            indice = IndiceTratto(indice)
-            Return If(indice < m_tratti.Count, m_tratti(indice), m_tratti(0))
+            Return m_tratti.Stile(indice)
         End Function
 
         Friend Function Testo(indice As Integer) As CadStileTesto
-            indice = IndiceTesto(indice)
-            Return If(indice < m_testi.Count, m_testi(indice), m_testi(0))
+            Return m_testi.Stile(indice)
         End Function
 
         Friend Function Retino(indice As Integer) As CadStileRetino
-            indice = IndiceRetino(indice)
-            Return If(indice < m_retini.Count, m_retini(indice), m_retini(0))
+            Return m_retini.Stile(indice)
         End Function
 
         Friend Function Quota(indice As Integer) As CadStileQuota
-            indice = IndiceQuota(indice)
-            Return If(indice < m_quote.Count, m_quote(indice), m_quote(0))
+            Return m_quote.Stile(indice)
         End Function
     End Class
 

@@ -119,12 +119,7 @@ Namespace OmniaIS
             Dim p() As G3dPunto = {New G3dPunto(), Vertice1, Vertice2, Vertice3, Vertice4, Vertice5, Vertice6}
 
             ' Centre of the block (mean of the vertices; inside, since the block is convex).
-            Dim c As New G3dPunto(0, 0, 0)
-            For k As Integer = 1 To 6
-                c.x += p(k).x / 6
-                c.y += p(k).y / 6
-                c.z += p(k).z / 6
-            Next
+            Dim c As G3dPunto = Media({p(1), p(2), p(3), p(4), p(5), p(6)})
 
             Dim fJ1() As G3dPunto = {p(1), p(2), p(3), p(6)}
             Dim fJ2() As G3dPunto = {p(3), p(4), p(5), p(6)}
@@ -211,29 +206,11 @@ Namespace OmniaIS
             End If
 
             If r1 > 0 AndAlso r2 - m * r1 < 0 Then
-                ' Sliding on J1 alone.
-                d = Somma(r, Per(m_n1, -r1))
-                Dim t As Double = d.Modulo
-                d.Versore()
-                If t = 0 OrElse Scal(d, m_out) <= 0 Then
-                    fs = FsNessunMoto
-                    Return TipoScivolamento.Nessuno
-                End If
-                fs = (CoeJ1 * m_a1 + r1 * tan1) / t
-                Return TipoScivolamento.ScivolamentoSuJ1
+                Return SuUnGiunto(r, m_n1, r1, CoeJ1 * m_a1, tan1, TipoScivolamento.ScivolamentoSuJ1, d, fs)
             End If
 
             If r2 > 0 AndAlso r1 - m * r2 < 0 Then
-                ' Sliding on J2 alone.
-                d = Somma(r, Per(m_n2, -r2))
-                Dim t As Double = d.Modulo
-                d.Versore()
-                If t = 0 OrElse Scal(d, m_out) <= 0 Then
-                    fs = FsNessunMoto
-                    Return TipoScivolamento.Nessuno
-                End If
-                fs = (CoeJ2 * m_a2 + r2 * tan2) / t
-                Return TipoScivolamento.ScivolamentoSuJ2
+                Return SuUnGiunto(r, m_n2, r2, CoeJ2 * m_a2, tan2, TipoScivolamento.ScivolamentoSuJ2, d, fs)
             End If
 
             ' Sliding on both joints along their line of intersection.
@@ -251,6 +228,23 @@ Namespace OmniaIS
             Return TipoScivolamento.ScivolamentoSuJ1J2
         End Function
 
+        ''' <summary>
+        ''' Sliding on one joint alone (outward normal n, normal load rn, cohesive force coesione):
+        ''' along the projection of r on the joint.
+        ''' </summary>
+        Private Function SuUnGiunto(r As G3dVettore, n As G3dVettore, rn As Double, coesione As Double, tanFi As Double,
+                                    tipo As TipoScivolamento, ByRef d As G3dVettore, ByRef fs As Double) As TipoScivolamento
+            d = Somma(r, Per(n, -rn))
+            Dim t As Double = d.Modulo
+            d.Versore()
+            If t = 0 OrElse Scal(d, m_out) <= 0 Then
+                fs = FsNessunMoto
+                Return TipoScivolamento.Nessuno
+            End If
+            fs = (coesione + rn * tanFi) / t
+            Return tipo
+        End Function
+
         ''' <summary>Unit normal of face f pointing away from the block centre c; area in a.</summary>
         Private Shared Function NormaleEsterna(f() As G3dPunto, c As G3dPunto, ByRef a As Double) As G3dVettore
             Dim n As New G3dVettore(0, 0, 0)
@@ -258,18 +252,23 @@ Namespace OmniaIS
                 n = Somma(n, (f(i) - f(0)).ProdVett(f(i + 1) - f(0)))
             Next
             n.Versore()
+            If Scal(n, Media(f) - c) < 0 Then n = Per(n, -1)
+            Dim chiuso(f.Length) As G3dPunto
+            f.CopyTo(chiuso, 0)
+            chiuso(f.Length) = f(0)
+            a = Math.Abs(G3d.AreaPoli(chiuso, f.Length, n))
+            Return n
+        End Function
+
+        ''' <summary>Mean of the points.</summary>
+        Private Shared Function Media(f() As G3dPunto) As G3dPunto
             Dim g As New G3dPunto(0, 0, 0)
             For Each q As G3dPunto In f
                 g.x += q.x / f.Length
                 g.y += q.y / f.Length
                 g.z += q.z / f.Length
             Next
-            If Scal(n, g - c) < 0 Then n = Per(n, -1)
-            Dim chiuso(f.Length) As G3dPunto
-            f.CopyTo(chiuso, 0)
-            chiuso(f.Length) = f(0)
-            a = Math.Abs(G3d.AreaPoli(chiuso, f.Length, n))
-            Return n
+            Return g
         End Function
 
         ''' <summary>Volume of the pyramid with base face f and apex c.</summary>

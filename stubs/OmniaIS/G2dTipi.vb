@@ -59,7 +59,7 @@ Namespace OmniaIS
                 Return Math.Sqrt(u * u + v * v)
             End Get
             Set(value As Double)
-                Dim m As Double = Math.Sqrt(u * u + v * v)
+                Dim m As Double = Modulo
                 If m = 0.0 Then Return
                 u = u * value / m
                 v = v * value / m
@@ -189,15 +189,15 @@ Namespace OmniaIS
         End Sub
     End Class
 
-    ''' <summary>An open polyline; side i joins vertex i to vertex i + 1.</summary>
-    Public Class G2dPolilinea
-        Private ReadOnly m_v As New List(Of G2dPunto)
+    ''' <summary>The vertex list shared by G2dPolilinea and G2dPoligono.</summary>
+    Public MustInherit Class G2dVertici
+        Friend ReadOnly m_v As New List(Of G2dPunto)
 
-        Public Sub New()
+        Protected Sub New()
         End Sub
 
         ''' <summary>n vertices at the origin, to be set by index.</summary>
-        Public Sub New(n As Integer)
+        Protected Sub New(n As Integer)
             For i As Integer = 1 To n
                 m_v.Add(G2dPunto.Zero)
             Next
@@ -220,6 +220,23 @@ Namespace OmniaIS
 
         Public Sub Aggiungi(p As G2dPunto)
             m_v.Add(p)
+        End Sub
+
+        ''' <summary>A copy of the vertices, in order.</summary>
+        Friend Function Punti() As G2dPunto()
+            Return m_v.ToArray()
+        End Function
+    End Class
+
+    ''' <summary>An open polyline; side i joins vertex i to vertex i + 1.</summary>
+    Public Class G2dPolilinea
+        Inherits G2dVertici
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(n As Integer)
+            MyBase.New(n)
         End Sub
 
         ''' <summary>Bounding box of the vertices (a zero box at the origin when there are none).</summary>
@@ -266,35 +283,13 @@ Namespace OmniaIS
 
     ''' <summary>A polygon; the last vertex may or may not repeat the first.</summary>
     Public Class G2dPoligono
-        Private ReadOnly m_v As New List(Of G2dPunto)
+        Inherits G2dVertici
 
         Public Sub New()
         End Sub
 
-        ''' <summary>n vertices at the origin, to be set by index.</summary>
         Public Sub New(n As Integer)
-            For i As Integer = 1 To n
-                m_v.Add(G2dPunto.Zero)
-            Next
-        End Sub
-
-        Public Property Vertice(i As Integer) As G2dPunto
-            Get
-                Return m_v(i)
-            End Get
-            Set(value As G2dPunto)
-                m_v(i) = value
-            End Set
-        End Property
-
-        Public ReadOnly Property NumVertici As Integer
-            Get
-                Return m_v.Count
-            End Get
-        End Property
-
-        Public Sub Aggiungi(p As G2dPunto)
-            m_v.Add(p)
+            MyBase.New(n)
         End Sub
 
         ''' <summary>Enclosed area (shoelace), positive whatever the vertex order.</summary>

@@ -44,7 +44,7 @@ Namespace OmniaIS
                 Return Math.Sqrt(u * u + v * v + w * w)
             End Get
             Set(value As Double)
-                Dim m As Double = Math.Sqrt(u * u + v * v + w * w)
+                Dim m As Double = Modulo
                 If m = 0.0 Then Return
                 u = u * value / m
                 v = v * value / m

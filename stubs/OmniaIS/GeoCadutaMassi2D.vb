@@ -234,20 +234,8 @@ Namespace OmniaIS
             End Property
 
             Friend Function Clona() As DatiBarriera
-                Dim c As New DatiBarriera
-                c.Punto0 = Punto0
-                c.Punto1 = Punto1
-                c.Nome = Nome
-                c.Verifica = Verifica
-                c.IndiceFs = IndiceFs
-                Dim t As TipologiaBarriera = Tipologia
-                c.Tipologia.Tipo = t.Tipo
-                c.Tipologia.Sel = t.Sel
-                c.Tipologia.Mel = t.Mel
-                c.Tipologia.ZonaSup = t.ZonaSup
-                c.Tipologia.CoeSup0 = t.CoeSup0
-                c.Tipologia.CoeSup1 = t.CoeSup1
-                c.Tipologia.TipoTerreno = t.TipoTerreno
+                Dim c As DatiBarriera = DirectCast(MemberwiseClone(), DatiBarriera)
+                c._Tipologia = Tipologia.Clona()
                 Return c
             End Function
         End Class
@@ -282,17 +270,8 @@ Namespace OmniaIS
             Public ReadOnly Property Masso As New DatiMasso
 
             Friend Function Clona() As DatiPuntoDisgaggio
-                Dim c As New DatiPuntoDisgaggio
-                c.Nome = Nome
-                c.Tipo = Tipo
-                c.Punto0 = Punto0
-                c.Punto1 = Punto1
-                c.NumeroMassi = NumeroMassi
-                c.Masso.Diametro = Masso.Diametro
-                c.Masso.DevDiametro = Masso.DevDiametro
-                c.Masso.Densita = Masso.Densita
-                c.Masso.Velocita = Masso.Velocita
-                c.Masso.DevVelocita = Masso.DevVelocita
+                Dim c As DatiPuntoDisgaggio = DirectCast(MemberwiseClone(), DatiPuntoDisgaggio)
+                c._Masso = Masso.Clona()
                 Return c
             End Function
         End Class

@@ -65,6 +65,24 @@ Namespace OmniaIS
             Return CInt(Math.Abs(s))
         End Function
 
+        ''' <summary>Translational energy (J) of a mass m (kg) at velocity v (cm/s).</summary>
+        Friend Shared Function EnergiaCinetica(m As Double, v As G2dVettore) As Double
+            Return 0.5 * m * (v.u * v.u + v.v * v.v) / 10000.0
+        End Function
+
+        ''' <summary>Rotational energy (J) of a moment of inertia j (kg·cm²) at ω (rad/s).</summary>
+        Friend Shared Function EnergiaRotazione(j As Double, omega As Double) As Double
+            Return 0.5 * j * omega * omega / 10000.0
+        End Function
+
+        ''' <summary>Halves [ta, tb] 60 times, keeping ta where prima is True and tb where it is False.</summary>
+        Private Shared Sub Dimezza(ByRef ta As Double, ByRef tb As Double, prima As Func(Of Double, Boolean))
+            For i As Integer = 1 To 60
+                Dim tm As Double = 0.5 * (ta + tb)
+                If prima(tm) Then ta = tm Else tb = tm
+            Next
+        End Sub
+
 #Region "Random numbers"
 
         ''' <summary>Uniform and normal samples from one generator (one per trajectory).</summary>
@@ -238,16 +256,12 @@ Namespace OmniaIS
                 Return Double.PositiveInfinity
             End Function
 
+            ''' <summary>The crossing of l in [ta, tb], where the side at ta is the sign of ga.</summary>
             Private Function Bisezione(l As Linea, ta As Double, tb As Double, ga As Double) As Double
-                For i As Integer = 1 To 60
-                    Dim tm As Double = 0.5 * (ta + tb)
-                    Dim gm As Double = l.Distanza(Posizione(tm))
-                    If (gm > 0.0) = (ga > 0.0) AndAlso gm <> 0.0 Then
-                        ta = tm : ga = gm
-                    Else
-                        tb = tm
-                    End If
-                Next
+                Dimezza(ta, tb, Function(tm)
+                                    Dim gm As Double = l.Distanza(Posizione(tm))
+                                    Return (gm > 0.0) = (ga > 0.0) AndAlso gm <> 0.0
+                                End Function)
                 Return tb
             End Function
 
@@ -259,10 +273,7 @@ Namespace OmniaIS
                 End If
                 Dim ta As Double = 0.0, tb As Double = durata
                 Dim crescente As Boolean = Posizione(durata).x >= P0.x
-                For i As Integer = 1 To 60
-                    Dim tm As Double = 0.5 * (ta + tb)
-                    If (Posizione(tm).x < x) = crescente Then ta = tm Else tb = tm
-                Next
+                Dimezza(ta, tb, Function(tm) (Posizione(tm).x < x) = crescente)
                 Return 0.5 * (ta + tb)
             End Function
 
@@ -429,6 +440,13 @@ Namespace OmniaIS
                 If jMin >= 0 Then iseg = jMin : Return zMin
                 Return Double.NaN
             End Function
+
+            ''' <summary>The segment of QuotaSotto for p (-1 if none).</summary>
+            Public Function SegmentoSotto(p As G2dPunto) As Integer
+                Dim j As Integer
+                QuotaSotto(p.x, p.y, j)
+                Return j
+            End Function
         End Class
 
 #End Region
@@ -499,11 +517,11 @@ Namespace OmniaIS
             End Sub
 
             Private Function Energia(v As G2dVettore) As Double
-                Return 0.5 * m_m * (v.u * v.u + v.v * v.v) / 10000.0
+                Return EnergiaCinetica(m_m, v)
             End Function
 
             Private Function EnergiaRot(omega As Double) As Double
-                Return 0.5 * m_j * omega * omega / 10000.0
+                Return EnergiaRotazione(m_j, omega)
             End Function
 
 #Region "Set-up"
@@ -723,8 +741,7 @@ Namespace OmniaIS
             End Function
 
             Private Function TerrenoSotto(p As G2dPunto) As Integer
-                Dim j As Integer
-                m_geo.QuotaSotto(p.x, p.y, j)
+                Dim j As Integer = m_geo.SegmentoSotto(p)
                 If j < 0 Then Return -1
                 Return m_geo.Terreno(j)
             End Function
@@ -871,9 +888,7 @@ Namespace OmniaIS
                     Dim tau As Double = m_tratto.PrimoIncrocio(m_lineeVolo, tauDa, tauMax, il)
                     If il < 0 Then
                         Dim pf As G2dPunto = m_tratto.Posizione(Math.Max(0.0, tauMax))
-                        Dim jf As Integer
-                        m_geo.QuotaSotto(pf.x, pf.y, jf)
-                        Termina(motivo, Math.Max(0.0, tauMax), jf)
+                        Termina(motivo, Math.Max(0.0, tauMax), m_geo.SegmentoSotto(pf))
                         Return
                     End If
                     Dim l As Linea = m_lineeVolo(il)
@@ -902,9 +917,7 @@ Namespace OmniaIS
                                 tauDa = tau + TauMin
                                 Continue Do
                             End If
-                            Dim j As Integer
-                            m_geo.QuotaSotto(p.x, p.y, j)
-                            Dim ev As DatiEvento = NuovoEvento(TipoEvento.Forza, j, p, t, v)
+                            Dim ev As DatiEvento = NuovoEvento(TipoEvento.Forza, m_geo.SegmentoSotto(p), p, t, v)
                             ImpostaParametri(ev, Parametri(TerrenoSotto(p), False), -1)
                             IniziaVolo(ev, p, v, omega)
                     End Select
@@ -924,11 +937,7 @@ Namespace OmniaIS
                     tb *= 2.0
                     If tb > m_op.MaxTempo Then Return Double.PositiveInfinity
                 Loop
-                Dim ta As Double = 0.0
-                For i As Integer = 1 To 60
-                    Dim tm As Double = 0.5 * (ta + tb)
-                    If m_tratto.Velocita(tm).Modulo >= m_vStop Then ta = tm Else tb = tm
-                Next
+                Dimezza(0.0, tb, Function(tm) m_tratto.Velocita(tm).Modulo >= m_vStop)
                 Return tb
             End Function
 
@@ -1052,11 +1061,7 @@ Namespace OmniaIS
                     Loop
                 End If
                 If tr.Posizione(tb).x < lungh Then Return Double.PositiveInfinity
-                Dim ta As Double = 0.0
-                For i As Integer = 1 To 60
-                    Dim tm As Double = 0.5 * (ta + tb)
-                    If tr.Posizione(tm).x < lungh Then ta = tm Else tb = tm
-                Next
+                Dimezza(0.0, tb, Function(tm) tr.Posizione(tm).x < lungh)
                 Return tb
             End Function
 
@@ -1097,7 +1102,7 @@ Namespace OmniaIS
                     omega1 = vt1 / m_r
                     ' the energy never increases
                     Dim e0 As Double = Energia(v) + EnergiaRot(omega)
-                    Dim e1 As Double = 0.5 * m_m * (vn1 * vn1 + vt1 * vt1) / 10000.0 + EnergiaRot(omega1)
+                    Dim e1 As Double = Energia(New G2dVettore(vn1, vt1)) + EnergiaRot(omega1)
                     If e1 > e0 AndAlso e1 > 0.0 Then
                         Dim f As Double = Math.Sqrt(e0 / e1)
                         vn1 *= f : vt1 *= f : omega1 *= f
@@ -1109,7 +1114,7 @@ Namespace OmniaIS
                     vn1 = -rn * vn
                     vt1 = pt.Rt * vt
                     ' rolling after the impact, within the energy left by the translation
-                    Dim eRot As Double = Math.Max(0.0, Energia(v) + EnergiaRot(omega) - 0.5 * m_m * (vn1 * vn1 + vt1 * vt1) / 10000.0)
+                    Dim eRot As Double = Math.Max(0.0, Energia(v) + EnergiaRot(omega) - Energia(New G2dVettore(vn1, vt1)))
                     Dim omMax As Double = Math.Sqrt(2.0 * eRot * 10000.0 / m_j)
                     omega1 = Math.Min(Math.Abs(vt1) / m_r, omMax) * If(vt1 >= 0.0, 1.0, -1.0)
                 End If

@@ -564,8 +564,8 @@ Namespace OmniaIS
                     v = ev.Tratto.Velocita(tau)
                     w = ev.Tratto.Omega(tau)
                 End If
-                eTr = 0.5 * tr.Masso.Massa * (v.u * v.u + v.v * v.v) / 10000.0
-                eRot = 0.5 * tr.Masso.MomJ * w * w / 10000.0
+                eTr = EnergiaCinetica(tr.Masso.Massa, v)
+                eRot = EnergiaRotazione(tr.Masso.MomJ, w)
             End Sub
 
             ''' <summary>The path of trajectory itr: each span sampled with at least nMin intervals of at most dt seconds.</summary>
@@ -718,7 +718,7 @@ Namespace OmniaIS
                 Dim js As Integer
                 Dim z As Double = m_geo.QuotaSotto(sz.X, p.y, js)
                 Dim h As Double = If(js >= 0, Math.Max(0.0, p.y - z), 0.0)
-                sz.Registra(itr, 0.5 * m * (v.u * v.u + v.v * v.v) / 10000.0, v.Modulo, h)
+                sz.Registra(itr, EnergiaCinetica(m, v), v.Modulo, h)
             End Sub
 
             ''' <summary>
@@ -760,7 +760,7 @@ Namespace OmniaIS
                         For k As Integer = 0 To n
                             Dim p As G2dPunto = tt.Posizione(durata * k / n)
                             Dim v As G2dVettore = tt.Velocita(durata * k / n)
-                            Dim e As Double = 0.5 * m * (v.u * v.u + v.v * v.v) / 10000.0
+                            Dim e As Double = EnergiaCinetica(m, v)
                             Dim js As Integer
                             Dim z As Double = m_geo.QuotaSotto(p.x, p.y, js)
                             If js < 0 Then Continue For
@@ -770,9 +770,7 @@ Namespace OmniaIS
                         Next
                     Next
                     If tr.Arresto = TipoArresto.VelocitaMinima OrElse tr.Arresto = TipoArresto.EnergiaMinima Then
-                        Dim pf As G2dPunto = tr(tr.NumeroEventi - 1).Punto
-                        Dim js As Integer
-                        m_geo.QuotaSotto(pf.x, pf.y, js)
+                        Dim js As Integer = m_geo.SegmentoSotto(tr(tr.NumeroEventi - 1).Punto)
                         If js >= 0 Then seg(js).NumFe += 1
                     End If
                 Next

@@ -85,7 +85,8 @@ Namespace GeoMassi
 
     End Class
 
-    Public Class EstGeoMassiDatiTerreno
+    ''' <summary>What a soil type and a forest type share: a description and a colour.</summary>
+    Public MustInherit Class EstGeoMassiDatiTipo
 
         Public Property Descrizione As String = String.Empty
 
@@ -102,6 +103,11 @@ Namespace GeoMassi
                 Colore = Color.FromArgb(value)
             End Set
         End Property
+
+    End Class
+
+    Public Class EstGeoMassiDatiTerreno
+        Inherits EstGeoMassiDatiTipo
 
         Public Property Rt As Double
         Public Property RtSdev As Double
@@ -129,22 +135,7 @@ Namespace GeoMassi
     End Class
 
     Public Class EstGeoMassiDatiForesta
-
-        Public Property Descrizione As String = String.Empty
-
-        <XmlIgnore>
-        Public Property Colore As Color
-
-        ''' <summary>Colore as an ARGB integer, for the XML.</summary>
-        <XmlElement("Colore")>
-        Public Property ColoreArgb As Integer
-            Get
-                Return Colore.ToArgb()
-            End Get
-            Set(value As Integer)
-                Colore = Color.FromArgb(value)
-            End Set
-        End Property
+        Inherits EstGeoMassiDatiTipo
 
         Public Property Hz As Double
         Public Property HzSdev As Double

@@ -1,5 +1,5 @@
-' Replacement for the maker's CalraraIS library (not available): the maker's logos and the centred image drawing,
-' written from their callers in src/.
+' Replacement for the maker's CalraraIS library (not available): the centred image drawing, written from its callers
+' in src/; the maker's logos are plain stand-ins, blank placeholder images.
 Namespace CalraraIS
 
     ''' <summary>

@@ -375,11 +375,16 @@ Partial Public Class CadutaMassi
             For i As Integer = cm_vrs_VertNum - 1 To rs + 1 Step -1
                 cm_vrs_VertX(i + 1) = cm_vrs_VertX(i)
                 cm_vrs_VertZ(i + 1) = cm_vrs_VertZ(i)
+                cm_vrs_PunTer(i + 1) = cm_vrs_PunTer(i)
+                cm_vrs_PunFor(i + 1) = cm_vrs_PunFor(i)
             Next
 
             'aggiunge il nuovo vertice
             cm_vrs_VertX(rs + 1) = Math.Round(v2.x, 1)
             cm_vrs_VertZ(rs + 1) = Math.Round(v2.y, 1)
+            ' Both halves of the split segment keep its terrain and forest.
+            cm_vrs_PunTer(rs + 1) = cm_vrs_PunTer(rs)
+            cm_vrs_PunFor(rs + 1) = cm_vrs_PunFor(rs)
 
             'aggiorna griglia
             AggiornaControlliGrigliaVersante()

@@ -89,8 +89,10 @@ Partial Public Class CadutaMassi
         Next
 
         ' Points whose terrain index equals iis are set back to type 0.
+        ' Points on a later type follow it down one index.
         For i = 0 To cm_vrs_VertNum - 1
             If cm_vrs_PunTer(i) = iis Then cm_vrs_PunTer(i) = 0
+            If cm_vrs_PunTer(i) > iis Then cm_vrs_PunTer(i) -= 1
         Next
 
         cm_ter_Num -= 1
@@ -209,8 +211,10 @@ Partial Public Class CadutaMassi
         Next
 
         ' Points whose forcing index equals iis are set back to type 0.
+        ' Points on a later type follow it down one index.
         For i = 0 To cm_vrs_VertNum - 1
             If cm_vrs_PunFor(i) = iis Then cm_vrs_PunFor(i) = 0
+            If cm_vrs_PunFor(i) > iis Then cm_vrs_PunFor(i) -= 1
         Next
 
         cm_for_nro -= 1

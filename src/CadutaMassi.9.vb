@@ -51,6 +51,8 @@ Partial Public Class CadutaMassi
         'sistema formazioni
         For i As Integer = 0 To cm_bar_num - 1
             If cm_bar_ifs(i) = s Then cm_bar_ifs(i) = 0
+            ' Barriers on a later set follow it down one index.
+            If cm_bar_ifs(i) > s Then cm_bar_ifs(i) -= 1
         Next
 
         cm_bar_fsb_nro -= 1
@@ -502,6 +504,10 @@ Partial Public Class CadutaMassi
             cm_vrs_VertX(cm_vrs_VertNum - 1 - i) = tx
             cm_vrs_VertZ(cm_vrs_VertNum - 1 - i) = tz
         Next
+        ' Segment i runs from vertex i to i + 1, so its terrain and forest are reversed over the
+        ' VertNum - 1 segments.
+        Array.Reverse(cm_vrs_PunTer, 0, cm_vrs_VertNum - 1)
+        Array.Reverse(cm_vrs_PunFor, 0, cm_vrs_VertNum - 1)
         AggiornaControlliGrigliaVersante()
 
         RidisegnaTutto()

@@ -12,8 +12,9 @@ Module ModuleDisegni
     ' Lateral limit of plane sliding: the dip direction of the plane within ±20° of the slope face's (Hoek & Bray).
     Private Const LIMITE_LATERALE As Double = 20.0
 
-    ' Centre and radius in pixels of the net being drawn, and the scale of pens and fonts (1 for 600 pixels).
-    ' They are set by PreparaFigura.
+    ' The figure being drawn; the centre and radius in pixels of its net, and the scale of pens and fonts (1 for 600
+    ' pixels). They are set by PreparaFigura.
+    Private m_bm As Bitmap
     Private m_cx As Single
     Private m_cy As Single
     Private m_r As Single
@@ -39,20 +40,14 @@ Module ModuleDisegni
     ''' Figure 1: the great circle of each joint plane and its pole, with the slope face when it is defined.
     ''' </summary>
     Public Sub SalvaDisegnoGiaciture(ByVal nomeFile As String, ByVal larghezza As Integer, ByVal altezza As Integer)
-        Dim bm As New Bitmap(larghezza, altezza)
-        Dim g As Graphics = Graphics.FromImage(bm)
-        PreparaFigura(g, larghezza, altezza, "Piani e poli - proiezione equiareale (Schmidt), emisfero inferiore")
+        Dim g As Graphics = PreparaFigura(larghezza, altezza, "Piani e poli - proiezione equiareale (Schmidt), emisfero inferiore")
 
-        Dim pnPiano As New Pen(Color.FromArgb(140, 0, 70, 170), 1.0F * m_sc)
         For i As Integer = 0 To g_numgia - 1
-            g.DrawLines(pnPiano, PuntiCerchioMassimo(g_dip(i), g_dipdir(i)))
+            DisegnaCerchioMassimo(g, Color.FromArgb(140, 0, 70, 170), 1.0F, g_dip(i), g_dipdir(i))
         Next
-        pnPiano.Dispose()
 
         If fronte_ok Then
-            Dim pnFronte As New Pen(Color.Black, 2.5F * m_sc)
-            g.DrawLines(pnFronte, PuntiCerchioMassimo(g_dip_fronte, g_dipdir_fronte))
-            pnFronte.Dispose()
+            DisegnaCerchioMassimo(g, Color.Black, 2.5F, g_dip_fronte, g_dipdir_fronte)
             EtichettaPiano(g, "Fr", Color.Black, g_dip_fronte, g_dipdir_fronte)
         End If
 
@@ -68,18 +63,14 @@ Module ModuleDisegni
             DisegnaVoceLegenda(g, 0, 2, SimboloLegenda.Linea, Color.Black, String.Format("Fr - fronte: dip = {0:0.#}° ; dipdir = {1:0.#}°", g_dip_fronte, g_dipdir_fronte))
         End If
 
-        g.Dispose()
-        bm.Save(nomeFile, ImageFormat.Png)
-        bm.Dispose()
+        SalvaFigura(g, nomeFile)
     End Sub
 
     ''' <summary>
     ''' Figure 2: the poles of the joint planes, numbered as in the report's table when they are few enough to read.
     ''' </summary>
     Public Sub SalvaDisegnoPoli(ByVal nomeFile As String, ByVal larghezza As Integer, ByVal altezza As Integer)
-        Dim bm As New Bitmap(larghezza, altezza)
-        Dim g As Graphics = Graphics.FromImage(bm)
-        PreparaFigura(g, larghezza, altezza, "Poli dei piani - proiezione equiareale (Schmidt), emisfero inferiore")
+        Dim g As Graphics = PreparaFigura(larghezza, altezza, "Poli dei piani - proiezione equiareale (Schmidt), emisfero inferiore")
 
         Dim fnt As New Font("Arial", 9.0F * m_sc, FontStyle.Regular, GraphicsUnit.Pixel)
         For i As Integer = 0 To g_numgia - 1
@@ -109,9 +100,7 @@ Module ModuleDisegni
             DisegnaVoceLegenda(g, 0, riga, SimboloLegenda.Triangolo, Color.Black, String.Format("polo del fronte Fr (dip = {0:0.#}° ; dipdir = {1:0.#}°)", g_dip_fronte, g_dipdir_fronte))
         End If
 
-        g.Dispose()
-        bm.Save(nomeFile, ImageFormat.Png)
-        bm.Dispose()
+        SalvaFigura(g, nomeFile)
     End Sub
 
     ''' <summary>
@@ -119,9 +108,7 @@ Module ModuleDisegni
     ''' cone around each node of a grid over the net, shaded by classes with their contour lines.
     ''' </summary>
     Public Sub SalvaDisegnoDensita(ByVal nomeFile As String, ByVal larghezza As Integer, ByVal altezza As Integer)
-        Dim bm As New Bitmap(larghezza, altezza)
-        Dim g As Graphics = Graphics.FromImage(bm)
-        PreparaFigura(g, larghezza, altezza, "Densità dei poli - proiezione equiareale (Schmidt), emisfero inferiore")
+        Dim g As Graphics = PreparaFigura(larghezza, altezza, "Densità dei poli - proiezione equiareale (Schmidt), emisfero inferiore")
 
         ' Counting cone: s_aper is its opening angle when set, otherwise the cone covers 1% of the hemisphere
         ' (1 - cos(semiapertura) = 0.01, a semi-aperture of 8.1°).
@@ -225,9 +212,7 @@ Module ModuleDisegni
             DisegnaVoceLegenda(g, 0, 3, SimboloLegenda.Nessuno, Color.Black, "nessun polo da contare")
         End If
 
-        g.Dispose()
-        bm.Save(nomeFile, ImageFormat.Png)
-        bm.Dispose()
+        SalvaFigura(g, nomeFile)
     End Sub
 
     ''' <summary>
@@ -244,9 +229,7 @@ Module ModuleDisegni
         Dim dip2 As Double = g_dip_markI_2(indice)
         Dim dir2 As Double = g_dipdir_markI_2(indice)
 
-        Dim bm As New Bitmap(larghezza, altezza)
-        Dim g As Graphics = Graphics.FromImage(bm)
-        PreparaFigura(g, larghezza, altezza, String.Format("Test di Markland n° {0} - proiezione equiareale (Schmidt), emisfero inferiore", indice + 1))
+        Dim g As Graphics = PreparaFigura(larghezza, altezza, String.Format("Test di Markland n° {0} - proiezione equiareale (Schmidt), emisfero inferiore", indice + 1))
 
         ' Friction circle: the lines plunging at phi; steeper lines lie inside it.
         Dim rAttrito As Single = RaggioImmersione(phi)
@@ -289,15 +272,9 @@ Module ModuleDisegni
         g.DrawString("f", fntF, Brushes.DarkOrange, pf.X + 2 * m_sc, pf.Y)
         fntF.Dispose()
 
-        pn = New Pen(Color.Black, 2.5F * m_sc)
-        g.DrawLines(pn, PuntiCerchioMassimo(dipF, dirF))
-        pn.Dispose()
-        pn = New Pen(Color.Red, 2.0F * m_sc)
-        g.DrawLines(pn, PuntiCerchioMassimo(dip1, dir1))
-        pn.Dispose()
-        pn = New Pen(Color.Blue, 2.0F * m_sc)
-        g.DrawLines(pn, PuntiCerchioMassimo(dip2, dir2))
-        pn.Dispose()
+        DisegnaCerchioMassimo(g, Color.Black, 2.5F, dipF, dirF)
+        DisegnaCerchioMassimo(g, Color.Red, 2.0F, dip1, dir1)
+        DisegnaCerchioMassimo(g, Color.Blue, 2.0F, dip2, dir2)
         EtichettaPiano(g, "Fr", Color.Black, dipF, dirF)
         EtichettaPiano(g, "D1", Color.Red, dip1, dir1)
         EtichettaPiano(g, "D2", Color.Blue, dip2, dir2)
@@ -339,9 +316,7 @@ Module ModuleDisegni
             DisegnaVoceLegenda(g, 0.45F, 3, SimboloLegenda.Nessuno, Color.DarkGreen, "nessuno scivolamento possibile")
         End If
 
-        g.Dispose()
-        bm.Save(nomeFile, ImageFormat.Png)
-        bm.Dispose()
+        SalvaFigura(g, nomeFile)
     End Sub
 
 #End Region
@@ -481,8 +456,11 @@ Module ModuleDisegni
 
 #Region "Disegno"
 
-    ' White background, smoothing, the title, and the place of the net and of the legend for this size.
-    Private Sub PreparaFigura(ByVal g As Graphics, ByVal larghezza As Integer, ByVal altezza As Integer, ByVal titolo As String)
+    ' A new figure of this size and its Graphics: white background, smoothing, the title, and the place of the net and
+    ' of the legend.
+    Private Function PreparaFigura(ByVal larghezza As Integer, ByVal altezza As Integer, ByVal titolo As String) As Graphics
+        m_bm = New Bitmap(larghezza, altezza)
+        Dim g As Graphics = Graphics.FromImage(m_bm)
         g.Clear(Color.White)
         g.SmoothingMode = SmoothingMode.AntiAlias
         g.TextRenderingHint = TextRenderingHint.AntiAlias
@@ -501,6 +479,22 @@ Module ModuleDisegni
         m_cx = larghezza / 2.0F
         m_cy = 42 * m_sc + m_r
         m_leg_y = m_cy + m_r + 26 * m_sc
+        Return g
+    End Function
+
+    ' Saves the figure as PNG at the path, replacing the file there.
+    Private Sub SalvaFigura(ByVal g As Graphics, ByVal nomeFile As String)
+        g.Dispose()
+        m_bm.Save(nomeFile, ImageFormat.Png)
+        m_bm.Dispose()
+        m_bm = Nothing
+    End Sub
+
+    ' Great circle of a plane with a pen of the given colour and width (scaled).
+    Private Sub DisegnaCerchioMassimo(ByVal g As Graphics, ByVal colore As Color, ByVal spessore As Single, ByVal dip As Double, ByVal dipdir As Double)
+        Dim pn As New Pen(colore, spessore * m_sc)
+        g.DrawLines(pn, PuntiCerchioMassimo(dip, dipdir))
+        pn.Dispose()
     End Sub
 
     ' Primitive, centre, ticks every 10°, the North mark and the labels of the other directions.

@@ -105,18 +105,19 @@ Namespace OmniaIS
         End Function
 
         Public Sub DatiCadMouseClick(sender As Object, e As CtrMiniCad.ISCadMouseEventArgs)
-            If m_comandi.Count = 0 Then Return
-            Dim cmd As AppComando = m_comandi(m_comandi.Count - 1)
-            Dim prima As String = cmd.Richiesta
-            cmd.MouseClick(e)
-            Segui(cmd, prima)
+            Inoltra(Sub(cmd) cmd.MouseClick(e))
         End Sub
 
         Public Sub DatiCadMouseMove(sender As Object, e As CtrMiniCad.ISCadMouseEventArgs)
+            Inoltra(Sub(cmd) cmd.MouseMove(e))
+        End Sub
+
+        ''' <summary>Gives the mouse input to the last command started and follows it up.</summary>
+        Private Sub Inoltra(input As Action(Of AppComando))
             If m_comandi.Count = 0 Then Return
             Dim cmd As AppComando = m_comandi(m_comandi.Count - 1)
             Dim prima As String = cmd.Richiesta
-            cmd.MouseMove(e)
+            input(cmd)
             Segui(cmd, prima)
         End Sub
 

@@ -182,13 +182,7 @@ Namespace OmniaIS
         ''' background colour (a CadDisegno or a CtrMiniCad).
         ''' </summary>
         Public Shared Function ImmagineBitmap(d As ICadDisegno, npixmax As Integer) As Image
-            Dim dis As CadDisegno
-            If TypeOf d Is CtrMiniCad Then
-                dis = DirectCast(d, CtrMiniCad).Disegno
-            Else
-                dis = DirectCast(d, CadDisegno)
-            End If
-            Return dis.Immagine(npixmax)
+            Return CadDisegno.Di(d).Immagine(npixmax)
         End Function
 
         ' ---------------------------------------------------------------- internal helpers

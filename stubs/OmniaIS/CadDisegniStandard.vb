@@ -82,11 +82,11 @@ Namespace OmniaIS
             Dim angX As Double = Math.Atan2(ax.v, ax.u) * 180.0 / Math.PI
             Dim P As Func(Of Double, Double, G2dPunto) = Function(t As Double, u As Double) o + ax * t + ay * u
 
-            Dim hv As Double = dis.Stili.Testo(sttValori).Testo.Altezza
-            Dim hl As Double = dis.Stili.Testo(sttLegenda).Testo.Altezza
-            Dim ht As Double = dis.Stili.Testo(sttTitolo).Testo.Altezza
-            Dim htx As Double = dis.Stili.Testo(sttTitoloX).Testo.Altezza
-            Dim hty As Double = dis.Stili.Testo(sttTitoloY).Testo.Altezza
+            Dim hv As Double = dis.Stili.Testi.Stile(sttValori).Testo.Altezza
+            Dim hl As Double = dis.Stili.Testi.Stile(sttLegenda).Testo.Altezza
+            Dim ht As Double = dis.Stili.Testi.Stile(sttTitolo).Testo.Altezza
+            Dim htx As Double = dis.Stili.Testi.Stile(sttTitoloX).Testo.Altezza
+            Dim hty As Double = dis.Stili.Testi.Stile(sttTitoloY).Testo.Altezza
 
             ' background and frame
             Dim fondo As New G2dPoligono

@@ -206,30 +206,44 @@ Namespace OmniaIS
         End Sub
 
         Public Sub AggiungiSegmento(p0 As G2dPunto, p1 As G2dPunto, livello As String, colore As Color, Optional stileTratto As Integer = -1) Implements ICadDisegno.AggiungiSegmento
-            m_livelli.Destinazione(livello).Oggetti.Add(New CadOggLinea({p0, p1}, False, colore, m_stili.IndiceTratto(stileTratto), -1))
+            AggiungiLinea({p0, p1}, False, livello, colore, stileTratto, -1)
         End Sub
 
         Public Sub AggiungiPolilinea(pol As G2dPolilinea, livello As String, colore As Color, Optional stileTratto As Integer = -1) Implements ICadDisegno.AggiungiPolilinea
-            m_livelli.Destinazione(livello).Oggetti.Add(New CadOggLinea(pol.Punti(), False, colore, m_stili.IndiceTratto(stileTratto), -1))
+            AggiungiLinea(pol.Punti(), False, livello, colore, stileTratto, -1)
         End Sub
 
         Public Sub AggiungiPoligono(pol As G2dPoligono, livello As String, colore As Color, Optional stileTratto As Integer = -1, Optional stileRetino As Integer = -1) Implements ICadDisegno.AggiungiPoligono
             Dim pts As New List(Of G2dPunto)(pol.Punti())
             ' a repeated first vertex only closes the outline, which is closed anyway
             If pts.Count > 1 AndAlso pts(0).x = pts(pts.Count - 1).x AndAlso pts(0).y = pts(pts.Count - 1).y Then pts.RemoveAt(pts.Count - 1)
-            m_livelli.Destinazione(livello).Oggetti.Add(New CadOggLinea(pts.ToArray(), True, colore, m_stili.IndiceTratto(stileTratto), m_stili.IndiceRetino(stileRetino)))
+            AggiungiLinea(pts.ToArray(), True, livello, colore, stileTratto, stileRetino)
         End Sub
 
         Public Sub AggiungiCerchio(centro As G2dPunto, raggio As Double, livello As String, colore As Color, Optional stileTratto As Integer = -1, Optional stileRetino As Integer = -1) Implements ICadDisegno.AggiungiCerchio
-            m_livelli.Destinazione(livello).Oggetti.Add(New CadOggCerchio(centro, raggio, colore, m_stili.IndiceTratto(stileTratto), m_stili.IndiceRetino(stileRetino)))
+            Dim c As New G2dCerchio(centro, raggio)
+            Dim st As Integer = m_stili.Tratti.Indice(stileTratto), sr As Integer = m_stili.Retini.Indice(stileRetino)
+            Aggiungi(livello, colore, Sub(dis, tr_rf, tr_fd, ist, opzd) Cad.DisegnaCerchio(dis, c, tr_rf, tr_fd, colore, ist.Tratti.Stile(st), ist.Retini.Stile(sr), opzd))
         End Sub
 
         Public Sub AggiungiTesto(p As G2dPunto, testo As String, angolo As Double, al As G2d.Allineamento, livello As String, colore As Color, Optional stileTesto As Integer = -1) Implements ICadDisegno.AggiungiTesto
-            m_livelli.Destinazione(livello).Oggetti.Add(New CadOggTesto(p, testo, angolo, al, colore, m_stili.IndiceTesto(stileTesto)))
+            Dim st As Integer = m_stili.Testi.Indice(stileTesto)
+            Aggiungi(livello, colore, Sub(dis, tr_rf, tr_fd, ist, opzd) Cad.DisegnaTesto(dis, p, testo, angolo, al, tr_rf, tr_fd, colore, ist.Testi.Stile(st), opzd))
         End Sub
 
         Public Sub AggiungiQuota(p1 As G2dPunto, p2 As G2dPunto, pLinea As G2dPunto, tipo As Cad.TipoQuota, testo As String, al As G2d.Allineamento, livello As String, colore As Color) Implements ICadDisegno.AggiungiQuota
-            m_livelli.Destinazione(livello).Oggetti.Add(New CadOggQuota(p1, p2, pLinea, tipo, testo, al, colore, m_stili.IndiceQuota(-1)))
+            m_livelli.Destinazione(livello).Oggetti.Add(New CadOggQuota(p1, p2, pLinea, tipo, testo, al, colore, m_stili.Quote.Indice(-1)))
+        End Sub
+
+        ''' <summary>A polyline, or (chiusa) a polygon filled from the hatch style.</summary>
+        Private Sub AggiungiLinea(pts As G2dPunto(), chiusa As Boolean, livello As String, colore As Color, stileTratto As Integer, stileRetino As Integer)
+            Dim st As Integer = m_stili.Tratti.Indice(stileTratto), sr As Integer = m_stili.Retini.Indice(stileRetino)
+            Aggiungi(livello, colore, Sub(dis, tr_rf, tr_fd, ist, opzd) Cad.DisegnaLinea(dis, pts, chiusa, tr_rf, tr_fd, colore, ist.Tratti.Stile(st), If(chiusa, ist.Retini.Stile(sr), Nothing)))
+        End Sub
+
+        ''' <summary>A figure for the layer named livello; the style indices are resolved now, the styles when it is drawn.</summary>
+        Private Sub Aggiungi(livello As String, colore As Color, disegna As CadDisegnaFigura)
+            m_livelli.Destinazione(livello).Oggetti.Add(New CadOggFigura(colore, disegna))
         End Sub
 
         Public Sub SvuotaLivelloAttivo() Implements ICadDisegno.SvuotaLivelloAttivo
@@ -237,6 +251,12 @@ Namespace OmniaIS
         End Sub
 
         ' ---------------------------------------------------------------- used by CtrMiniCad, Cad and DXF
+
+        ''' <summary>The drawing itself, or the one a CtrMiniCad shows.</summary>
+        Friend Shared Function Di(dis As ICadDisegno) As CadDisegno
+            If TypeOf dis Is CtrMiniCad Then Return DirectCast(dis, CtrMiniCad).Disegno
+            Return DirectCast(dis, CadDisegno)
+        End Function
 
         Friend ReadOnly Property TrasfRF As G2dTrasf
             Get

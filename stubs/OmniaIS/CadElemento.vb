@@ -81,67 +81,22 @@ Namespace OmniaIS
         Friend MustOverride Sub Disegna(dis As WGdiDisegnatore, tr_rf As G2dTrasf, tr_fd As G2dTrasf, ist As CadInsStili, opzd As Cad.OpzDisegno)
     End Class
 
-    ''' <summary>A segment, a polyline or (chiusa) a polygon.</summary>
-    Friend Class CadOggLinea
+    ''' <summary>How a figure is drawn: the one Cad call that paints it, its style indices resolved from ist.</summary>
+    Friend Delegate Sub CadDisegnaFigura(dis As WGdiDisegnatore, tr_rf As G2dTrasf, tr_fd As G2dTrasf, ist As CadInsStili, opzd As Cad.OpzDisegno)
+
+    ''' <summary>A segment, a polyline, a polygon, a circle or a text (see CadDisegno.Aggiungi*).</summary>
+    Friend Class CadOggFigura
         Inherits CadOggetto
 
-        Private ReadOnly m_pts As G2dPunto()
-        Private ReadOnly m_chiusa As Boolean
-        Private ReadOnly m_st As Integer
-        Private ReadOnly m_sr As Integer
+        Private ReadOnly m_disegna As CadDisegnaFigura
 
-        Friend Sub New(pts As G2dPunto(), chiusa As Boolean, colore As Color, stileTratto As Integer, stileRetino As Integer)
+        Friend Sub New(colore As Color, disegna As CadDisegnaFigura)
             MyBase.New(colore)
-            m_pts = pts
-            m_chiusa = chiusa
-            m_st = stileTratto
-            m_sr = stileRetino
+            m_disegna = disegna
         End Sub
 
         Friend Overrides Sub Disegna(dis As WGdiDisegnatore, tr_rf As G2dTrasf, tr_fd As G2dTrasf, ist As CadInsStili, opzd As Cad.OpzDisegno)
-            Cad.DisegnaLinea(dis, m_pts, m_chiusa, tr_rf, tr_fd, Colore, ist.Tratto(m_st), If(m_chiusa, ist.Retino(m_sr), Nothing))
-        End Sub
-    End Class
-
-    Friend Class CadOggCerchio
-        Inherits CadOggetto
-
-        Private ReadOnly m_c As G2dCerchio
-        Private ReadOnly m_st As Integer
-        Private ReadOnly m_sr As Integer
-
-        Friend Sub New(centro As G2dPunto, raggio As Double, colore As Color, stileTratto As Integer, stileRetino As Integer)
-            MyBase.New(colore)
-            m_c = New G2dCerchio(centro, raggio)
-            m_st = stileTratto
-            m_sr = stileRetino
-        End Sub
-
-        Friend Overrides Sub Disegna(dis As WGdiDisegnatore, tr_rf As G2dTrasf, tr_fd As G2dTrasf, ist As CadInsStili, opzd As Cad.OpzDisegno)
-            Cad.DisegnaCerchio(dis, m_c, tr_rf, tr_fd, Colore, ist.Tratto(m_st), ist.Retino(m_sr), opzd)
-        End Sub
-    End Class
-
-    Friend Class CadOggTesto
-        Inherits CadOggetto
-
-        Private ReadOnly m_p As G2dPunto
-        Private ReadOnly m_testo As String
-        Private ReadOnly m_angolo As Double
-        Private ReadOnly m_al As G2d.Allineamento
-        Private ReadOnly m_st As Integer
-
-        Friend Sub New(p As G2dPunto, testo As String, angolo As Double, al As G2d.Allineamento, colore As Color, stileTesto As Integer)
-            MyBase.New(colore)
-            m_p = p
-            m_testo = testo
-            m_angolo = angolo
-            m_al = al
-            m_st = stileTesto
-        End Sub
-
-        Friend Overrides Sub Disegna(dis As WGdiDisegnatore, tr_rf As G2dTrasf, tr_fd As G2dTrasf, ist As CadInsStili, opzd As Cad.OpzDisegno)
-            Cad.DisegnaTesto(dis, m_p, m_testo, m_angolo, m_al, tr_rf, tr_fd, Colore, ist.Testo(m_st), opzd)
+            m_disegna(dis, tr_rf, tr_fd, ist, opzd)
         End Sub
     End Class
 
@@ -172,7 +127,7 @@ Namespace OmniaIS
         End Sub
 
         Friend Overrides Sub Disegna(dis As WGdiDisegnatore, tr_rf As G2dTrasf, tr_fd As G2dTrasf, ist As CadInsStili, opzd As Cad.OpzDisegno)
-            Dim sq As CadStileQuota = ist.Quota(m_sq)
+            Dim sq As CadStileQuota = ist.Quote.Stile(m_sq)
             Dim h As Double = sq.Testo.Altezza
             Dim linee As New CadStileTratto
             linee.DimensioniStile = Cad.DimensioniStile.Assolute

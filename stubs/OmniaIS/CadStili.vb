@@ -150,16 +150,17 @@ Namespace OmniaIS
     ''' <summary>
     ''' The style set of a drawing: one list per kind, each with an active style. Index 0 of every kind
     ''' always exists (thinnest line; text 1 unit high; hatch 0 = solid fill in the element's colour;
-    ''' dimension text 1 unit high). Styles are found by index (Indice) or by name.
+    ''' dimension text 1 unit high). Styles are found by index (Indice) or by name. For the drawing, an index of -1
+    ''' means the active style and an index that does not exist means style 0.
     ''' </summary>
     Public Class CadInsStili
-        Private ReadOnly m_tratti As New ElencoStili(Of CadStileTratto)
-        Private ReadOnly m_testi As New ElencoStili(Of CadStileTesto)
-        Private ReadOnly m_retini As New ElencoStili(Of CadStileRetino)
-        Private ReadOnly m_quote As New ElencoStili(Of CadStileQuota)
+        Friend ReadOnly Tratti As New ElencoStili(Of CadStileTratto)
+        Friend ReadOnly Testi As New ElencoStili(Of CadStileTesto)
+        Friend ReadOnly Retini As New ElencoStili(Of CadStileRetino)
+        Friend ReadOnly Quote As New ElencoStili(Of CadStileQuota)
 
         ''' <summary>The styles of one kind and the index of the active one.</summary>
-        Private Class ElencoStili(Of T As CadStile)
+        Friend Class ElencoStili(Of T As CadStile)
             Private ReadOnly m_lista As New List(Of T)
             Private m_attivo As Integer
 
@@ -204,14 +205,14 @@ Namespace OmniaIS
 
         ''' <summary>Removes every style and puts back the four styles at index 0, all active.</summary>
         Friend Sub Svuota()
-            m_tratti.Svuota(New CadStileTratto)
-            m_testi.Svuota(New CadStileTesto)
-            m_retini.Svuota(New CadStileRetino With {.UsaRiempimento = True})
-            m_quote.Svuota(New CadStileQuota)
+            Tratti.Svuota(New CadStileTratto)
+            Testi.Svuota(New CadStileTesto)
+            Retini.Svuota(New CadStileRetino With {.UsaRiempimento = True})
+            Quote.Svuota(New CadStileQuota)
         End Sub
 
         Public Sub AttivaStileTratto(indice As Integer)
-            m_tratti.Attiva(indice)
+            Tratti.Attiva(indice)
         End Sub
 
         Public Function AggiungiStileTratto(spessore As Single, attiva As Boolean) As CadStileTratto
@@ -221,7 +222,7 @@ Namespace OmniaIS
         Public Function AggiungiStileTratto(nome As String, spessore As Single, attiva As Boolean) As CadStileTratto
             Dim s As New CadStileTratto
             s.Tratto.Spessore = spessore
-            Return m_tratti.Aggiungi(s, nome, attiva)
+            Return Tratti.Aggiungi(s, nome, attiva)
         End Function
 
         Public Function AggiungiStileTesto(altezza As Single, font As String, attiva As Boolean) As CadStileTesto
@@ -232,7 +233,7 @@ Namespace OmniaIS
             Dim s As New CadStileTesto
             s.Testo.Altezza = altezza
             s.Testo.NomeFont = font
-            Return m_testi.Aggiungi(s, nome, attiva)
+            Return Testi.Aggiungi(s, nome, attiva)
         End Function
 
         Public Function AggiungiStileRetino(attiva As Boolean) As CadStileRetino
@@ -240,73 +241,39 @@ Namespace OmniaIS
         End Function
 
         Public Function AggiungiStileRetino(nome As String, attiva As Boolean) As CadStileRetino
-            Return m_retini.Aggiungi(New CadStileRetino, nome, attiva)
+            Return Retini.Aggiungi(New CadStileRetino, nome, attiva)
         End Function
 
         Public Function AggiungiStileQuota(altezza As Single, font As String, attiva As Boolean) As CadStileQuota
             Dim s As New CadStileQuota
             s.Testo.Altezza = altezza
             s.Testo.NomeFont = font
-            Return m_quote.Aggiungi(s, "", attiva)
+            Return Quote.Aggiungi(s, "", attiva)
         End Function
 
         Public Function ContieneStileTratto(nome As String) As Boolean
-            Return m_tratti.Trova(nome) IsNot Nothing
+            Return Tratti.Trova(nome) IsNot Nothing
         End Function
 
         Public Function ContieneStileTesto(nome As String) As Boolean
-            Return m_testi.Trova(nome) IsNot Nothing
+            Return Testi.Trova(nome) IsNot Nothing
         End Function
 
         Public Function ContieneStileRetino(nome As String) As Boolean
-            Return m_retini.Trova(nome) IsNot Nothing
+            Return Retini.Trova(nome) IsNot Nothing
         End Function
 
         ''' <summary>The line style with that name, or Nothing.</summary>
         Public Function StileTratto(nome As String) As CadStileTratto
-            Return m_tratti.Trova(nome)
+            Return Tratti.Trova(nome)
         End Function
 
         Public Function StileTesto(nome As String) As CadStileTesto
-            Return m_testi.Trova(nome)
+            Return Testi.Trova(nome)
         End Function
 
         Public Function StileRetino(nome As String) As CadStileRetino
-            Return m_retini.Trova(nome)
-        End Function
-
-        ' --- used by the drawing: an index of -1 means the active style; an index that does not exist means style 0
-
-        Friend Function IndiceTratto(indice As Integer) As Integer
-            Return m_tratti.Indice(indice)
-        End Function
-
-        Friend Function IndiceTesto(indice As Integer) As Integer
-            Return m_testi.Indice(indice)
-        End Function
-
-        Friend Function IndiceRetino(indice As Integer) As Integer
-            Return m_retini.Indice(indice)
-        End Function
-
-        Friend Function IndiceQuota(indice As Integer) As Integer
-            Return m_quote.Indice(indice)
-        End Function
-
-        Friend Function Tratto(indice As Integer) As CadStileTratto
-            Return m_tratti.Stile(indice)
-        End Function
-
-        Friend Function Testo(indice As Integer) As CadStileTesto
-            Return m_testi.Stile(indice)
-        End Function
-
-        Friend Function Retino(indice As Integer) As CadStileRetino
-            Return m_retini.Stile(indice)
-        End Function
-
-        Friend Function Quota(indice As Integer) As CadStileQuota
-            Return m_quote.Stile(indice)
+            Return Retini.Trova(nome)
         End Function
     End Class
 

@@ -349,8 +349,7 @@ Namespace OmniaIS
         ''' </summary>
         Public Sub GriImposta(nRighe As Integer, nColonne As Integer, b As Boolean)
             PreparaRicostruzione()
-            m_codice = True
-            Try
+            Using DaCodice()
                 m_dgv.Rows.Clear()
                 m_dgv.Columns.Clear()
                 m_colonne.Clear()
@@ -365,12 +364,8 @@ Namespace OmniaIS
                 For c As Integer = 0 To m_nc - 1
                     ColonnaCambiata(c)
                 Next
-                m_dgv.CurrentCell = Nothing
-                m_dgv.ClearSelection()
-            Finally
-                m_codice = False
-            End Try
-            ImpostaSelezione(-1)
+            End Using
+            NessunaSelezione()
         End Sub
 
         ''' <summary>The number of rows; setting it keeps the columns and the values of the rows that remain.</summary>
@@ -381,8 +376,7 @@ Namespace OmniaIS
             Set(value As Integer)
                 PreparaRicostruzione()
                 Dim n As Integer = Math.Max(0, value)
-                m_codice = True
-                Try
+                Using DaCodice()
                     Do While m_righe.Count > n
                         Dim ultima As Integer = m_righe.Count - 1
                         If m_nc > 0 Then m_dgv.Rows.RemoveAt(ultima)
@@ -390,12 +384,8 @@ Namespace OmniaIS
                         m_titoliRighe.RemoveAt(ultima)
                     Loop
                     If m_righe.Count < n Then AggiungiRighe(n - m_righe.Count)
-                    m_dgv.CurrentCell = Nothing
-                    m_dgv.ClearSelection()
-                Finally
-                    m_codice = False
-                End Try
-                ImpostaSelezione(-1)
+                End Using
+                NessunaSelezione()
             End Set
         End Property
 
@@ -414,23 +404,7 @@ Namespace OmniaIS
 
         ''' <summary>Selects row r (its first cell becomes the current cell); outside the rows, selects none.</summary>
         Public Sub GriAttivaRiga(r As Integer)
-            If r < 0 OrElse r >= m_righe.Count OrElse m_nc = 0 Then
-                m_codice = True
-                Try
-                    m_dgv.CurrentCell = Nothing
-                Finally
-                    m_codice = False
-                End Try
-                ImpostaSelezione(-1)
-                Return
-            End If
-            m_codice = True
-            Try
-                m_dgv.CurrentCell = m_dgv.Rows(r).Cells(0)
-            Finally
-                m_codice = False
-            End Try
-            ImpostaSelezione(r)
+            ImpostaSelezione(ImpostaCorrente(r))
         End Sub
 
         ''' <summary>The width of the row-title column.</summary>
@@ -482,8 +456,7 @@ Namespace OmniaIS
                     Case TabTipoDato.Elenco
                         cella.Indice = IndiceInElenco(col.TipoDatoElenco, cella.Testo)
                     Case TabTipoDato.Numero
-                        Dim letto As Decimal
-                        If UMis.LeggiNumero(cella.Testo, letto) Then cella.Numero = col.TipoDatoGrandezza.AInterno(letto, col.TipoDatoIndiceUnita)
+                        col.TipoDatoGrandezza.LeggiInterno(cella.Testo, col.TipoDatoIndiceUnita, cella.Numero)
                 End Select
                 ScrittaDaCodice(r, c)
             End Set
@@ -565,13 +538,11 @@ Namespace OmniaIS
             Dim nuovoIndice As Integer = cella.Indice
             Select Case col.TipoDato
                 Case TabTipoDato.Numero
-                    Dim letto As Decimal
-                    If Not UMis.LeggiNumero(testo, letto) Then
+                    If Not col.TipoDatoGrandezza.LeggiInterno(testo, col.TipoDatoIndiceUnita, nuovoNumero) Then
                         Segnala(r, c)
                         Mostra(r, c)
                         Return
                     End If
-                    nuovoNumero = col.TipoDatoGrandezza.AInterno(letto, col.TipoDatoIndiceUnita)
                     nuovoTesto = testo
                 Case TabTipoDato.Elenco
                     Dim elenco As String() = col.TipoDatoElenco
@@ -709,17 +680,7 @@ Namespace OmniaIS
         ''' </summary>
         Private Sub Dgv_HandleCreated(sender As Object, e As EventArgs)
             m_dgv.BeginInvoke(New Action(Sub()
-                                             If m_dgv.IsCurrentCellInEditMode Then Return
-                                             m_codice = True
-                                             Try
-                                                 If m_sel >= 0 AndAlso m_sel < m_dgv.Rows.Count AndAlso m_nc > 0 Then
-                                                     m_dgv.CurrentCell = m_dgv.Rows(m_sel).Cells(0)
-                                                 Else
-                                                     m_dgv.CurrentCell = Nothing
-                                                 End If
-                                             Finally
-                                                 m_codice = False
-                                             End Try
+                                             If Not m_dgv.IsCurrentCellInEditMode Then ImpostaCorrente(m_sel)
                                          End Sub))
         End Sub
 
@@ -731,6 +692,24 @@ Namespace OmniaIS
             If r = m_sel Then Return
             m_sel = r
             RaiseEvent ISGriSelectedIndexChanged(Me, New ISGriSelectedIndexChangedEventArgs())
+        End Sub
+
+        ''' <summary>Makes the first cell of row r the current cell, or none when r is not a shown row; returns r or -1.</summary>
+        Private Function ImpostaCorrente(r As Integer) As Integer
+            If r < 0 OrElse r >= m_dgv.Rows.Count OrElse m_nc = 0 Then r = -1
+            Using DaCodice()
+                m_dgv.CurrentCell = If(r < 0, Nothing, m_dgv.Rows(r).Cells(0))
+            End Using
+            Return r
+        End Function
+
+        ''' <summary>After a rebuild: no current cell and no row selected.</summary>
+        Private Sub NessunaSelezione()
+            Using DaCodice()
+                m_dgv.CurrentCell = Nothing
+                m_dgv.ClearSelection()
+            End Using
+            ImpostaSelezione(-1)
         End Sub
 
         ''' <summary>Signals a refused or unreadable value in cell (r, c) as GriSegnala says.</summary>
@@ -759,6 +738,26 @@ Namespace OmniaIS
 
 #Region "Showing"
 
+        ''' <summary>Raises m_codice until the result is disposed: what the grid then writes into the DataGridView is not the user's.</summary>
+        Private Function DaCodice() As IDisposable
+            m_codice = True
+            Return New FineCodice(Me)
+        End Function
+
+        Private NotInheritable Class FineCodice
+            Implements IDisposable
+
+            Private ReadOnly m_griglia As CtrGriStringhe
+
+            Friend Sub New(griglia As CtrGriStringhe)
+                m_griglia = griglia
+            End Sub
+
+            Public Sub Dispose() Implements IDisposable.Dispose
+                m_griglia.m_codice = False
+            End Sub
+        End Class
+
         ''' <summary>Before a rebuild: drops any edit in progress and any open list.</summary>
         Private Sub PreparaRicostruzione()
             m_generazione += 1
@@ -766,13 +765,10 @@ Namespace OmniaIS
             m_elenco.Visible = False
             If m_inEvento > 0 Then m_scrittoDaCodice = True
             If m_dgv.IsCurrentCellInEditMode Then
-                m_codice = True
-                Try
+                Using DaCodice()
                     m_dgv.CancelEdit()
                     m_dgv.EndEdit()
-                Finally
-                    m_codice = False
-                End Try
+                End Using
             End If
         End Sub
 
@@ -805,8 +801,7 @@ Namespace OmniaIS
             If c >= m_dgv.Columns.Count Then Return
             Dim t As TitoloColonna = m_colonne(c)
             Dim dc As DataGridViewColumn = m_dgv.Columns(c)
-            m_codice = True
-            Try
+            Using DaCodice()
                 Dim simbolo As String = t.TipoDatoGrandezza.Simbolo(t.TipoDatoIndiceUnita)
                 If t.TipoDato = TabTipoDato.Numero AndAlso simbolo.Length > 0 Then
                     dc.HeaderText = t.Titolo & " [" & simbolo & "]"
@@ -821,9 +816,7 @@ Namespace OmniaIS
                 ' Lists and colours are changed by a double click, not by typing.
                 dc.ReadOnly = t.SolaLettura OrElse t.TipoDato = TabTipoDato.Elenco OrElse t.TipoDato = TabTipoDato.Colore OrElse
                               t.TipoDato = TabTipoDato.TColor
-            Finally
-                m_codice = False
-            End Try
+            End Using
             For r As Integer = 0 To m_righe.Count - 1
                 Dim cella As Cella = m_righe(r)(c)
                 If t.TipoDato = TabTipoDato.Elenco AndAlso cella.Indice < 0 AndAlso cella.Testo.Length > 0 Then
@@ -836,13 +829,10 @@ Namespace OmniaIS
         Friend Sub RigaCambiata(r As Integer)
             If m_nc = 0 OrElse r >= m_dgv.Rows.Count Then Return
             Dim t As TitoloRiga = m_titoliRighe(r)
-            m_codice = True
-            Try
+            Using DaCodice()
                 m_dgv.Rows(r).HeaderCell.Value = t.Titolo
                 m_dgv.Rows(r).HeaderCell.ToolTipText = t.Descrizione
-            Finally
-                m_codice = False
-            End Try
+            End Using
         End Sub
 
         ''' <summary>The text a cell shows ("" for a colour cell, which shows its colour).</summary>
@@ -869,8 +859,7 @@ Namespace OmniaIS
             Dim cella As Cella = m_righe(r)(c)
             Dim dc As DataGridViewCell = m_dgv.Rows(r).Cells(c)
             Dim testo As String = TestoCella(r, c)
-            m_codice = True
-            Try
+            Using DaCodice()
                 Select Case m_colonne(c).TipoDato
                     Case TabTipoDato.Colore, TabTipoDato.TColor
                         dc.Style.BackColor = cella.Colore
@@ -881,9 +870,7 @@ Namespace OmniaIS
                 End Select
                 cella.Mostrato = testo
                 dc.Value = testo
-            Finally
-                m_codice = False
-            End Try
+            End Using
         End Sub
 
         Private Shared Function IndiceInElenco(elenco As String(), testo As String) As Integer

@@ -36,14 +36,33 @@ Namespace OmniaIS
 
     End Module
 
+    ''' <summary>A result control: it shows the analysis given as MasDati and fills its tables again when it changes.</summary>
+    Public MustInherit Class CtrMas2Risultati
+        Inherits UserControl
+
+        Protected m_dati As GeoCadutaMassi2D.DatiAnalisi
+
+        ''' <summary>The analysis shown; Nothing empties the tables.</summary>
+        Public Property MasDati As GeoCadutaMassi2D.DatiAnalisi
+            Get
+                Return m_dati
+            End Get
+            Set(value As GeoCadutaMassi2D.DatiAnalisi)
+                m_dati = value
+                Riempi()
+            End Set
+        End Property
+
+        Protected MustOverride Sub Riempi()
+    End Class
+
     ''' <summary>
     ''' The trajectories of an analysis (one row each, row i = trajectory i) and, below, the events of
     ''' the selected trajectory (row j = event j).
     ''' </summary>
     Public Class CtrMas2Traiettorie
-        Inherits UserControl
+        Inherits CtrMas2Risultati
 
-        Private m_dati As GeoCadutaMassi2D.DatiAnalisi
         Private ReadOnly m_traiettorie As DataGridView
         Private ReadOnly m_eventi As DataGridView
 
@@ -80,18 +99,7 @@ Namespace OmniaIS
             AddHandler m_traiettorie.SelectionChanged, AddressOf Traiettorie_SelectionChanged
         End Sub
 
-        ''' <summary>The analysis shown; Nothing empties the tables.</summary>
-        Public Property MasDati As GeoCadutaMassi2D.DatiAnalisi
-            Get
-                Return m_dati
-            End Get
-            Set(value As GeoCadutaMassi2D.DatiAnalisi)
-                m_dati = value
-                Riempi()
-            End Set
-        End Property
-
-        Private Sub Riempi()
+        Protected Overrides Sub Riempi()
             m_eventi.Rows.Clear()
             m_traiettorie.Rows.Clear()
             If m_dati Is Nothing Then Return
@@ -164,9 +172,8 @@ Namespace OmniaIS
     ''' the energy, speed and height along the barrier of those blocks.
     ''' </summary>
     Public Class CtrMas2Barriere
-        Inherits UserControl
+        Inherits CtrMas2Risultati
 
-        Private m_dati As GeoCadutaMassi2D.DatiAnalisi
         Private ReadOnly m_barriere As DataGridView
 
         Public Sub New()
@@ -187,29 +194,14 @@ Namespace OmniaIS
             Controls.Add(m_barriere)
         End Sub
 
-        ''' <summary>The analysis shown; Nothing empties the table.</summary>
-        Public Property MasDati As GeoCadutaMassi2D.DatiAnalisi
-            Get
-                Return m_dati
-            End Get
-            Set(value As GeoCadutaMassi2D.DatiAnalisi)
-                m_dati = value
-                Riempi()
-            End Set
-        End Property
-
-        Private Sub Riempi()
+        Protected Overrides Sub Riempi()
             m_barriere.Rows.Clear()
             If m_dati Is Nothing Then Return
             Dim bb As GeoCadutaMassi2D.DatiBarriere = m_dati.DatiBarriere
             For b As Integer = 0 To bb.NumeroBarriere - 1
                 Dim rb As GeoCadutaMassi2D.RisultatiBarriera = bb(b)
-                Dim trattenuti As Integer = 0
-                For k As Integer = 0 To rb.NumeroPassaggi - 1
-                    If rb.Passaggio(k).Trattenuto Then trattenuti += 1
-                Next
                 m_barriere.Rows.Add(b + 1, rb.Barriera.Nome, rb.Barriera.Altezza / 100.0,
-                                    rb.NumeroPassaggi, rb.NumeroImpatti, trattenuti,
+                                    rb.NumeroPassaggi, rb.NumeroImpatti, rb.NumeroTrattenuti,
                                     rb.Percentile(Function(p) p.Energia, 100.0) / 1000.0,
                                     rb.Percentile(Function(p) p.Energia, 95.0) / 1000.0,
                                     rb.Percentile(Function(p) p.Velocita, 100.0) / 100.0,
@@ -227,9 +219,8 @@ Namespace OmniaIS
     ''' section that no trajectory crosses.
     ''' </summary>
     Public Class CtrMas2Sezioni
-        Inherits UserControl
+        Inherits CtrMas2Risultati
 
-        Private m_dati As GeoCadutaMassi2D.DatiAnalisi
         Private ReadOnly m_sezioni As DataGridView
 
         Public Sub New()
@@ -247,18 +238,7 @@ Namespace OmniaIS
             Controls.Add(m_sezioni)
         End Sub
 
-        ''' <summary>The analysis shown; Nothing empties the table.</summary>
-        Public Property MasDati As GeoCadutaMassi2D.DatiAnalisi
-            Get
-                Return m_dati
-            End Get
-            Set(value As GeoCadutaMassi2D.DatiAnalisi)
-                m_dati = value
-                Riempi()
-            End Set
-        End Property
-
-        Private Sub Riempi()
+        Protected Overrides Sub Riempi()
             m_sezioni.Rows.Clear()
             If m_dati Is Nothing Then Return
             Dim ss As GeoCadutaMassi2D.DatiSezioni = m_dati.DatiSezioni

@@ -148,23 +148,20 @@ Namespace OmniaIS
         Private Sub Conferma()
             If Not m_modificato Then Return
             m_modificato = False
-            Dim letto As Decimal
-            If Not UMis.LeggiNumero(m_testo.Text, letto) Then
-                Segnala()
-                Mostra()
-                Return
+            Dim nuovo As Double
+            Dim accettato As Boolean = m_grandezza.LeggiInterno(m_testo.Text, m_indice, nuovo)
+            If accettato Then
+                Dim e As New ISNumTextChangingEventArgs(nuovo)
+                RaiseEvent ISNumTextChanging(Me, e)
+                accettato = e.ConsentiModifica
             End If
-            Dim nuovo As Double = m_grandezza.AInterno(letto, m_indice)
-            Dim e As New ISNumTextChangingEventArgs(nuovo)
-            RaiseEvent ISNumTextChanging(Me, e)
-            If Not e.ConsentiModifica Then
+            If accettato Then
+                m_valore = nuovo
+            Else
                 Segnala()
-                Mostra()
-                Return
             End If
-            m_valore = nuovo
             Mostra()
-            RaiseEvent ISNumTextChanged(Me, EventArgs.Empty)
+            If accettato Then RaiseEvent ISNumTextChanged(Me, EventArgs.Empty)
         End Sub
 
         ''' <summary>Colours the box for a moment; with Aggiungi also says so in a tooltip.</summary>

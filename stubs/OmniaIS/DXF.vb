@@ -23,12 +23,7 @@ Namespace OmniaIS
         End Sub
 
         Public Shared Sub Scrivi(percorso As String, dis As ICadDisegno, opt As Cad.OpzEsportaDxf)
-            Dim d As CadDisegno
-            If TypeOf dis Is CtrMiniCad Then
-                d = DirectCast(dis, CtrMiniCad).Disegno
-            Else
-                d = DirectCast(dis, CadDisegno)
-            End If
+            Dim d As CadDisegno = CadDisegno.Di(dis)
             If opt Is Nothing Then opt = New Cad.OpzEsportaDxf
             Dim w As New DxfScrittore(opt.EsportaRetini)
             For Each l As CadLivello In d.Livelli.Elenco
@@ -54,31 +49,15 @@ Namespace OmniaIS
             Dim k As Integer = 0
             Dim inEntita As Boolean = False
             While k < codici.Count
-                If codici(k) = 0 Then
-                    Select Case valori(k)
-                        Case "SECTION"
-                            inEntita = k + 1 < codici.Count AndAlso codici(k + 1) = 2 AndAlso valori(k + 1) = "ENTITIES"
-                            k += 1
-                        Case "ENDSEC"
-                            inEntita = False
-                            k += 1
-                        Case "LWPOLYLINE"
-                            If inEntita Then
-                                k = LeggiLwPolilinea(codici, valori, k + 1, doc)
-                            Else
-                                k += 1
-                            End If
-                        Case "POLYLINE"
-                            If inEntita Then
-                                k = LeggiPolilinea(codici, valori, k + 1, doc)
-                            Else
-                                k += 1
-                            End If
-                        Case "EOF"
-                            Exit While
-                        Case Else
-                            k += 1
-                    End Select
+                ' the name of the entity or section mark that starts at group k ("" inside one)
+                Dim nome As String = If(codici(k) = 0, valori(k), "")
+                If nome = "EOF" Then Exit While
+                If nome = "SECTION" Then inEntita = k + 1 < codici.Count AndAlso codici(k + 1) = 2 AndAlso valori(k + 1) = "ENTITIES"
+                If nome = "ENDSEC" Then inEntita = False
+                If inEntita AndAlso nome = "LWPOLYLINE" Then
+                    k = LeggiLwPolilinea(codici, valori, k + 1, doc)
+                ElseIf inEntita AndAlso nome = "POLYLINE" Then
+                    k = LeggiPolilinea(codici, valori, k + 1, doc)
                 Else
                     k += 1
                 End If

@@ -253,11 +253,14 @@ Namespace OmniaIS
 
             Public ReadOnly Property NumeroImpatti As Integer
                 Get
-                    Dim n As Integer = 0
-                    For Each p As PassaggioBarriera In m_passaggi
-                        If p.Impatto Then n += 1
-                    Next
-                    Return n
+                    Return m_passaggi.FindAll(Function(p) p.Impatto).Count
+                End Get
+            End Property
+
+            ''' <summary>The blocks the barrier held.</summary>
+            Friend ReadOnly Property NumeroTrattenuti As Integer
+                Get
+                    Return m_passaggi.FindAll(Function(p) p.Trattenuto).Count
                 End Get
             End Property
 

@@ -14,10 +14,11 @@ Namespace OmniaIS
         End Property
     End Class
 
-    ''' <summary>An element of the report; it appends itself to the report when constructed.</summary>
+    ''' <summary>An element of the report; it appends itself to the report rel when constructed (a table cell, whose
+    ''' row holds it, is given no report).</summary>
     Public MustInherit Class RelElemento
         Protected Sub New(rel As RelRelazione)
-            rel.Elementi.Add(Me)
+            If rel IsNot Nothing Then rel.Elementi.Add(Me)
         End Sub
     End Class
 
@@ -81,13 +82,13 @@ Namespace OmniaIS
         Inherits RelParte
     End Class
 
-    ''' <summary>A paragraph: text runs appended in order. Inserisci("") alone makes an empty spacer line.</summary>
-    Public Class RelEParagrafo
+    ''' <summary>The content of a paragraph or of a table cell: text runs, line breaks and images in order.</summary>
+    Public MustInherit Class RelContenuto
         Inherits RelElemento
 
         Private ReadOnly m_parti As New List(Of RelParte)
 
-        Public Sub New(rel As RelRelazione)
+        Protected Sub New(rel As RelRelazione)
             MyBase.New(rel)
         End Sub
 
@@ -107,6 +108,15 @@ Namespace OmniaIS
 
         Public Sub Inserisci(testo As String, tipo As RelStileTes.RelCarTipo)
             m_parti.Add(New RelSpezzone(testo, New RelStileTes(Color.Empty, tipo, RelStileTes.RelPosTesto.normale, False, False)))
+        End Sub
+    End Class
+
+    ''' <summary>A paragraph: text runs appended in order. Inserisci("") alone makes an empty spacer line.</summary>
+    Public Class RelEParagrafo
+        Inherits RelContenuto
+
+        Public Sub New(rel As RelRelazione)
+            MyBase.New(rel)
         End Sub
     End Class
 
@@ -145,18 +155,14 @@ Namespace OmniaIS
     ''' <summary>A table cell: appends itself to its row; holds text runs, line breaks and images in order,
     ''' and its own style once StileCrea has been called.</summary>
     Public Class RelTabCella
-        Private ReadOnly m_parti As New List(Of RelParte)
+        Inherits RelContenuto
+
         Private m_stile As RelStileCel
 
         Public Sub New(riga As RelTabRiga)
+            MyBase.New(Nothing)
             riga.Celle.Add(Me)
         End Sub
-
-        Public ReadOnly Property Parti As List(Of RelParte)
-            Get
-                Return m_parti
-            End Get
-        End Property
 
         ''' <summary>The cell style; Nothing until StileCrea is called.</summary>
         Public ReadOnly Property Stile As RelStileCel
@@ -169,25 +175,13 @@ Namespace OmniaIS
             m_stile = New RelStileCel
         End Sub
 
-        Public Sub Inserisci(testo As String)
-            m_parti.Add(New RelSpezzone(testo, Nothing))
-        End Sub
-
-        Public Sub Inserisci(testo As String, stile As RelStileTes)
-            m_parti.Add(New RelSpezzone(testo, stile))
-        End Sub
-
-        Public Sub Inserisci(testo As String, tipo As RelStileTes.RelCarTipo)
-            m_parti.Add(New RelSpezzone(testo, New RelStileTes(Color.Empty, tipo, RelStileTes.RelPosTesto.normale, False, False)))
-        End Sub
-
         Public Sub ACapo()
-            m_parti.Add(New RelACapo)
+            Parti.Add(New RelACapo)
         End Sub
 
         Public Sub Immagine(file As String, formato As RelImmagine.RelImgFormato, dimensione As RelStileImm.RelDimImmagine,
                             larghezza As Double, altezza As Double)
-            m_parti.Add(New RelImmagine(file, formato, New RelStileImm(dimensione, larghezza, altezza)))
+            Parti.Add(New RelImmagine(file, formato, New RelStileImm(dimensione, larghezza, altezza)))
         End Sub
     End Class
 

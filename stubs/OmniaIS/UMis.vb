@@ -223,9 +223,13 @@ Namespace OmniaIS
             Return valore / CDbl(UnitaDi(indice).Valore * m_fattore)
         End Function
 
-        ''' <summary>A value given in unit number indice expressed in internal units.</summary>
-        Friend Function AInterno(valore As Decimal, indice As Integer) As Double
-            Return CDbl(valore * UnitaDi(indice).Valore * m_fattore)
+        ''' <summary>Reads a number typed in unit number indice (see UMis.LeggiNumero) into valore, in internal units; False
+        ''' (valore unchanged) when the text is not a number.</summary>
+        Friend Function LeggiInterno(testo As String, indice As Integer, ByRef valore As Double) As Boolean
+            Dim letto As Decimal
+            If Not UMis.LeggiNumero(testo, letto) Then Return False
+            valore = CDbl(letto * UnitaDi(indice).Valore * m_fattore)
+            Return True
         End Function
     End Class
 

@@ -20,6 +20,19 @@ Friend Module Avvio
         Return d
     End Function
 
+    ''' <summary>The pixels of the image (every passo-th column and row) whose colour is within tolleranza of the colour,
+    ''' the distance being the sum of the differences of red, green and blue.</summary>
+    Friend Function PixelVicini(bmp As Bitmap, colore As Color, tolleranza As Integer, Optional passo As Integer = 1) As Integer
+        Dim n As Integer = 0
+        For x As Integer = 0 To bmp.Width - 1 Step passo
+            For y As Integer = 0 To bmp.Height - 1 Step passo
+                Dim c = bmp.GetPixel(x, y)
+                If Math.Abs(CInt(c.R) - colore.R) + Math.Abs(CInt(c.G) - colore.G) + Math.Abs(CInt(c.B) - colore.B) < tolleranza Then n += 1
+            Next
+        Next
+        Return n
+    End Function
+
 End Module
 
 ''' <summary>
@@ -47,8 +60,9 @@ Friend Class Utente
 
     Private Sub Rispondi(sender As Object, e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            ' The progress window of the analysis closes by itself.
-            If Not f.Modal OrElse TypeOf f Is FrmMsgEsecuzioneBgt Then Continue For
+            ' The progress window of the analysis closes by itself. A window not yet shown takes no clicks: the
+            ' next tick answers it.
+            If Not f.Modal OrElse Not f.Visible OrElse TypeOf f Is FrmMsgEsecuzioneBgt Then Continue For
             Finestre.Add(f.GetType().Name)
             Dim pulsanti = f.Controls.OfType(Of Button)().ToList()
             Dim conferma = pulsanti.FirstOrDefault(Function(b) b.Text = "Save" OrElse b.Text = "Open")
@@ -60,6 +74,7 @@ Friend Class Utente
                     f.Close()
                 End If
             ElseIf conferma IsNot Nothing Then
+                If Not conferma.CanSelect Then Continue For
                 Dim percorso As String = If(m_percorsi.Count > 0, m_percorsi.Dequeue(), Nothing)
                 If percorso Is Nothing Then
                     pulsanti.First(Function(b) b.Text = "Cancel").PerformClick()

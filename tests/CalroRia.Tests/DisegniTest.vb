@@ -8,16 +8,9 @@ Public Class DisegniTest
 
     ''' <summary>The pixels of the image within a small distance of the colour (JPEG blurs thin lines).</summary>
     Private Shared Function Pixel(nf As String, colore As Color) As Integer
-        Dim n As Integer = 0
         Using bmp As New Bitmap(nf)
-            For x As Integer = 0 To bmp.Width - 1
-                For y As Integer = 0 To bmp.Height - 1
-                    Dim c = bmp.GetPixel(x, y)
-                    If Math.Abs(CInt(c.R) - colore.R) + Math.Abs(CInt(c.G) - colore.G) + Math.Abs(CInt(c.B) - colore.B) < 150 Then n += 1
-                Next
-            Next
+            Return PixelVicini(bmp, colore, 150)
         End Using
-        Return n
     End Function
 
     Private Shared Function LatoMaggiore(nf As String) As Integer

@@ -36,16 +36,9 @@ Public Class RelazioniTest
         Return l
     End Function
 
-    ''' <summary>The pixels near a colour.</summary>
+    ''' <summary>The pixels near a colour, every other column and row.</summary>
     Private Shared Function Pixel(bmp As Bitmap, c As Color) As Integer
-        Dim n As Integer = 0
-        For x As Integer = 0 To bmp.Width - 1 Step 2
-            For y As Integer = 0 To bmp.Height - 1 Step 2
-                Dim p = bmp.GetPixel(x, y)
-                If Math.Abs(CInt(p.R) - c.R) + Math.Abs(CInt(p.G) - c.G) + Math.Abs(CInt(p.B) - c.B) < 60 Then n += 1
-            Next
-        Next
-        Return n
+        Return PixelVicini(bmp, c, 60, 2)
     End Function
 
     Private Shared Function Voce(f As Form1, testo As String) As ToolStripItem

@@ -1,7 +1,3 @@
-Imports System.Drawing.Drawing2D
-Imports System.Drawing.Imaging
-Imports System.Drawing.Text
-
 ''' <summary>
 ''' Stereonet drawings saved by the joint and Markland reports (ModuleTesti.3.vb). Each routine draws an
 ''' equal-area (Schmidt) lower-hemisphere projection of the g_* joint data into a bitmap of the given size and

@@ -1,5 +1,4 @@
 ' Replacement for the maker's OmniaIS library (not available): the command queue of the drawing and its standard commands, written from their callers in src/.
-Imports System.ComponentModel
 
 Namespace OmniaIS
 

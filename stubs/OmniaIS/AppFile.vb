@@ -1,7 +1,4 @@
 ' Replacement for the maker's OmniaIS library (not available): the project file writer and reader (AppSalvaFile, AppApriFile), written from their callers in src/.
-Imports System.Globalization
-Imports System.IO
-Imports System.Text
 
 Namespace OmniaIS
 

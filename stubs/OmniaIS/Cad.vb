@@ -1,5 +1,4 @@
 ' Replacement for the maker's OmniaIS library (not available): the shared drawing functions (Cad) and the GDI+ drawer, written from their callers in src/.
-Imports System.Drawing.Drawing2D
 
 Namespace OmniaIS
 

@@ -1,5 +1,4 @@
 ' Replacement for the maker's OmniaIS library (not available): the drawing model (ICadDisegno, layers, CadDisegno), written from its callers in src/.
-Imports System.Drawing.Drawing2D
 
 Namespace OmniaIS
 

@@ -1,6 +1,4 @@
 ' Replacement for the maker's OmniaIS library (not available): the drawing control, written from its callers in src/.
-Imports System.ComponentModel
-Imports System.Drawing.Drawing2D
 
 Namespace OmniaIS
 

@@ -1,6 +1,5 @@
 ' Replacement for the maker's OmniaIS library (not available): the panel column CtrPanColonna and its collapsible
 ' sections CtrPanTendina, written from their callers in src/.
-Imports System.Drawing.Drawing2D
 
 Namespace OmniaIS
 

@@ -1,7 +1,4 @@
 ' Replacement for the maker's OmniaIS library (not available): DXF writing of a drawing and reading of 2D polylines, written from their callers in src/.
-Imports System.Globalization
-Imports System.IO
-Imports System.Text
 
 Namespace OmniaIS
 

@@ -1,5 +1,4 @@
 ' Replacement for the maker's OmniaIS library (not available): limit equilibrium of a 3D rock wedge, written from its callers in src/.
-Imports System.Collections.Generic
 
 Namespace OmniaIS
 

@@ -1,7 +1,5 @@
 ' Replacement for the maker's OmniaIS library (not available): the program descriptor and the XNA test, written from
 ' their callers in src/. Its licence check is a plain stand-in that always refuses: no protection key exists here.
-Imports System.IO
-Imports System.Reflection
 
 Namespace OmniaIS
 

@@ -1,6 +1,5 @@
 ' Replacement for the maker's OmniaIS library (not available): the 2D rock-fall simulation, written from its callers in src/.
 ' Units: lengths cm, time s, velocity cm/s, mass kg, energy J (E = ½·m·v²/10⁴), angles in degrees, ω in rad/s (clockwise positive).
-Imports System.Threading.Tasks
 
 Namespace OmniaIS
 

@@ -1,6 +1,4 @@
 ' Replacement for the maker's GeoMassi library (not available): the data of a 2D rock-fall section exchanged as XML, written from its caller in src/ (ImportaDaGeoMassi).
-Imports System.Collections.Generic
-Imports System.Xml.Serialization
 
 Namespace GeoMassi
 

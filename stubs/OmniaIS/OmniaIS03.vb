@@ -1,6 +1,4 @@
 ' Replacement for the maker's OmniaIS03 library (not available): the protection-key module index and a command-line helper, written from their callers in src/.
-Imports System.Collections.Generic
-Imports System.Text
 
 Namespace OmniaIS03
 

@@ -1,7 +1,4 @@
 ' Replacement for the maker's OmniaIS library (not available): the report writer, one self-contained HTML file, written from its callers in src/.
-Imports System.Globalization
-Imports System.IO
-Imports System.Text
 
 Namespace OmniaIS
 

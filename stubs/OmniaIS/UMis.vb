@@ -2,7 +2,6 @@
 ' UMisSistema, UMisConvenzioni), written from their callers in src/.
 ' Values live in the program's internal units (cm, cm/s, s, kg, J, degrees, daN/cm³); a quantity only converts them
 ' to and from the unit chosen by its index, for display and input.
-Imports System.Globalization
 
 Namespace OmniaIS
 

@@ -1,6 +1,4 @@
 ' Replacement for the maker's OmniaIS library (not available): reading an object from an XML file (XmlConv), written from its caller in src/.
-Imports System.IO
-Imports System.Xml.Serialization
 
 Namespace OmniaIS
 

@@ -1,5 +1,3 @@
-Imports System.Xml.Serialization
-
 ''' <summary>The start, the new project, the project file and the GeoMassi import.</summary>
 Public Class ProgettoTest
 

@@ -1,5 +1,3 @@
-Imports System.IO
-Imports System.Text.RegularExpressions
 Imports OmniaIS.GeoCadutaMassi2D
 
 ''' <summary>The reports, saved as the program saves them: g_dp.ProgSalvaRelazione with a Crea* builder, the user

@@ -64,10 +64,11 @@ Module ModuleStabilita2D
 
         If acqua AndAlso st2d_Zw > 0 Then
             ' Water stands in the crack up to st2d_Zw above its bottom; its pressure falls linearly to zero at the toe.
-            Dim pw As New G2dPunto(pd.x, pd.y + Math.Min(st2d_Zw, pc.y - pd.y))
+            Dim hw As Double = Math.Min(st2d_Zw, pc.y - pd.y)
+            Dim pw As New G2dPunto(pd.x, pd.y + hw)
             dis.AggiungiSegmento(pd, pw, "", Color.Blue)
             Dim n As New G2dVettore(Math.Sin(st2d_inc_psci * Math.PI / 180), -Math.Cos(st2d_inc_psci * Math.PI / 180))
-            n.Modulo = Math.Min(st2d_Zw, pc.y - pd.y) * 0.5
+            n.Modulo = hw * 0.5
             Dim pressione As New G2dPoligono
             pressione.Aggiungi(pa)
             pressione.Aggiungi(pd)

@@ -31,35 +31,23 @@ Namespace OmniaIS
         Public Class AppComandoEventArgs
             Inherits EventArgs
 
-            Private ReadOnly m_cmd As AppComando
-
-            Friend Sub New(cmd As AppComando)
-                m_cmd = cmd
-            End Sub
-
             ''' <summary>The command that has finished.</summary>
             Public ReadOnly Property Comando As AppComando
-                Get
-                    Return m_cmd
-                End Get
-            End Property
+
+            Friend Sub New(cmd As AppComando)
+                Comando = cmd
+            End Sub
         End Class
 
         Public Class AppRichiestaEventArgs
             Inherits EventArgs
 
-            Private ReadOnly m_testo As String
-
-            Friend Sub New(testo As String)
-                m_testo = testo
-            End Sub
-
             ''' <summary>What the command waits for.</summary>
             Public ReadOnly Property Richiesta As String
-                Get
-                    Return m_testo
-                End Get
-            End Property
+
+            Friend Sub New(testo As String)
+                Richiesta = testo
+            End Sub
         End Class
 
         Public Event IsCmdEseguito(sender As Object, e As AppComandoEventArgs)

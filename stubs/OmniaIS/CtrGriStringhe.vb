@@ -34,60 +34,24 @@ Namespace OmniaIS
         Public Class ISGriTextChangingEventArgs
             Inherits EventArgs
 
-            Private ReadOnly m_col As Integer
-            Private ReadOnly m_rig As Integer
-            Private ReadOnly m_stringa As String
-            Private ReadOnly m_numero As Double
-            Private ReadOnly m_colore As Color
-            Private ReadOnly m_indice As Integer
-
-            Friend Sub New(col As Integer, rig As Integer, stringa As String, numero As Double, colore As Color, indice As Integer)
-                m_col = col
-                m_rig = rig
-                m_stringa = stringa
-                m_numero = numero
-                m_colore = colore
-                m_indice = indice
-            End Sub
-
             Public ReadOnly Property ICol As Integer
-                Get
-                    Return m_col
-                End Get
-            End Property
-
             Public ReadOnly Property IRig As Integer
-                Get
-                    Return m_rig
-                End Get
-            End Property
-
             ''' <summary>The text typed, or the text of the item chosen in a list.</summary>
             Public ReadOnly Property ValoreStringaNuovo As String
-                Get
-                    Return m_stringa
-                End Get
-            End Property
-
             ''' <summary>The number typed, in internal units.</summary>
             Public ReadOnly Property ValoreNumeroNuovo As Double
-                Get
-                    Return m_numero
-                End Get
-            End Property
-
             Public ReadOnly Property ValoreColoreNuovo As Color
-                Get
-                    Return m_colore
-                End Get
-            End Property
-
             ''' <summary>The index of the item chosen in a list.</summary>
             Public ReadOnly Property ValoreElencoStringheNuovo As Integer
-                Get
-                    Return m_indice
-                End Get
-            End Property
+
+            Friend Sub New(col As Integer, rig As Integer, stringa As String, numero As Double, colore As Color, indice As Integer)
+                ICol = col
+                IRig = rig
+                ValoreStringaNuovo = stringa
+                ValoreNumeroNuovo = numero
+                ValoreColoreNuovo = colore
+                ValoreElencoStringheNuovo = indice
+            End Sub
 
             ''' <summary>True (the default) accepts the value; False refuses it.</summary>
             Public Property ConsentiModifica As Boolean = True

@@ -25,17 +25,11 @@ Namespace OmniaIS
         Public Class ISCadMouseEventArgs
             Inherits EventArgs
 
-            Private ReadOnly m_p As G2dPunto
+            Public ReadOnly Property PuntoReale As G2dPunto
 
             Public Sub New(puntoReale As G2dPunto)
-                m_p = puntoReale
+                Me.PuntoReale = puntoReale
             End Sub
-
-            Public ReadOnly Property PuntoReale As G2dPunto
-                Get
-                    Return m_p
-                End Get
-            End Property
         End Class
 
         ''' <summary>A caught grip: the element, the index of its control point and where it was.</summary>

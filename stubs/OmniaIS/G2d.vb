@@ -29,29 +29,17 @@ Namespace OmniaIS
         End Enum
 
         Public Structure Allineamento
-            Private ReadOnly m_oriz As AllinOriz
-            Private ReadOnly m_vert As AllinVert
+            Public ReadOnly Property Orizzontale As AllinOriz
+            Public ReadOnly Property Verticale As AllinVert
 
             Public Shared ReadOnly Centrato As New Allineamento(AllinOriz.Centro, AllinVert.Centro)
             Public Shared ReadOnly SopraCentro As New Allineamento(AllinOriz.Centro, AllinVert.Sopra)
             Public Shared ReadOnly SottoCentro As New Allineamento(AllinOriz.Centro, AllinVert.Sotto)
 
             Public Sub New(o As AllinOriz, v As AllinVert)
-                m_oriz = o
-                m_vert = v
+                Orizzontale = o
+                Verticale = v
             End Sub
-
-            Public ReadOnly Property Orizzontale As AllinOriz
-                Get
-                    Return m_oriz
-                End Get
-            End Property
-
-            Public ReadOnly Property Verticale As AllinVert
-                Get
-                    Return m_vert
-                End Get
-            End Property
         End Structure
 
         Public Shared Function DistanzaPuntoPunto(a As G2dPunto, b As G2dPunto) As Double

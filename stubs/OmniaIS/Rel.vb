@@ -5,13 +5,7 @@ Namespace OmniaIS
 
     ''' <summary>A report: the ordered list of its elements (titles, paragraphs, tables, images).</summary>
     Public Class RelRelazione
-        Private ReadOnly m_elementi As New List(Of RelElemento)
-
-        Public ReadOnly Property Elementi As List(Of RelElemento)
-            Get
-                Return m_elementi
-            End Get
-        End Property
+        Public ReadOnly Property Elementi As New List(Of RelElemento)
     End Class
 
     ''' <summary>An element of the report; it appends itself to the report rel when constructed (a table cell, whose
@@ -26,26 +20,14 @@ Namespace OmniaIS
     Public Class RelETitolo
         Inherits RelElemento
 
-        Private ReadOnly m_testo As String
-        Private ReadOnly m_livello As Integer
+        Public ReadOnly Property Testo As String
+        Public ReadOnly Property Livello As Integer
 
         Public Sub New(testo As String, livello As Integer, rel As RelRelazione)
             MyBase.New(rel)
-            m_testo = testo
-            m_livello = livello
+            Me.Testo = testo
+            Me.Livello = livello
         End Sub
-
-        Public ReadOnly Property Testo As String
-            Get
-                Return m_testo
-            End Get
-        End Property
-
-        Public ReadOnly Property Livello As Integer
-            Get
-                Return m_livello
-            End Get
-        End Property
     End Class
 
     ''' <summary>A part of the content of a paragraph or of a table cell: a text run, a line break or an image.</summary>
@@ -56,25 +38,13 @@ Namespace OmniaIS
     Public Class RelSpezzone
         Inherits RelParte
 
-        Private ReadOnly m_testo As String
-        Private ReadOnly m_stile As RelStileTes
+        Public ReadOnly Property Testo As String
+        Public ReadOnly Property Stile As RelStileTes
 
         Public Sub New(testo As String, stile As RelStileTes)
-            m_testo = If(testo, "")
-            m_stile = stile
+            Me.Testo = If(testo, "")
+            Me.Stile = stile
         End Sub
-
-        Public ReadOnly Property Testo As String
-            Get
-                Return m_testo
-            End Get
-        End Property
-
-        Public ReadOnly Property Stile As RelStileTes
-            Get
-                Return m_stile
-            End Get
-        End Property
     End Class
 
     ''' <summary>A line break inside a table cell.</summary>
@@ -86,28 +56,22 @@ Namespace OmniaIS
     Public MustInherit Class RelContenuto
         Inherits RelElemento
 
-        Private ReadOnly m_parti As New List(Of RelParte)
+        Public ReadOnly Property Parti As New List(Of RelParte)
 
         Protected Sub New(rel As RelRelazione)
             MyBase.New(rel)
         End Sub
 
-        Public ReadOnly Property Parti As List(Of RelParte)
-            Get
-                Return m_parti
-            End Get
-        End Property
-
         Public Sub Inserisci(testo As String)
-            m_parti.Add(New RelSpezzone(testo, Nothing))
+            Parti.Add(New RelSpezzone(testo, Nothing))
         End Sub
 
         Public Sub Inserisci(testo As String, stile As RelStileTes)
-            m_parti.Add(New RelSpezzone(testo, stile))
+            Parti.Add(New RelSpezzone(testo, stile))
         End Sub
 
         Public Sub Inserisci(testo As String, tipo As RelStileTes.RelCarTipo)
-            m_parti.Add(New RelSpezzone(testo, New RelStileTes(Color.Empty, tipo, RelStileTes.RelPosTesto.normale, False, False)))
+            Parti.Add(New RelSpezzone(testo, New RelStileTes(Color.Empty, tipo, RelStileTes.RelPosTesto.normale, False, False)))
         End Sub
     End Class
 
@@ -124,32 +88,20 @@ Namespace OmniaIS
     Public Class RelETabella
         Inherits RelElemento
 
-        Private ReadOnly m_righe As New List(Of RelTabRiga)
+        Public ReadOnly Property Righe As New List(Of RelTabRiga)
 
         Public Sub New(rel As RelRelazione)
             MyBase.New(rel)
         End Sub
-
-        Public ReadOnly Property Righe As List(Of RelTabRiga)
-            Get
-                Return m_righe
-            End Get
-        End Property
     End Class
 
     ''' <summary>A table row: appends itself to its table; holds its cells in order.</summary>
     Public Class RelTabRiga
-        Private ReadOnly m_celle As New List(Of RelTabCella)
+        Public ReadOnly Property Celle As New List(Of RelTabCella)
 
         Public Sub New(tab As RelETabella)
             tab.Righe.Add(Me)
         End Sub
-
-        Public ReadOnly Property Celle As List(Of RelTabCella)
-            Get
-                Return m_celle
-            End Get
-        End Property
     End Class
 
     ''' <summary>A table cell: appends itself to its row; holds text runs, line breaks and images in order,
@@ -189,19 +141,13 @@ Namespace OmniaIS
     Public Class RelEImmagine
         Inherits RelElemento
 
-        Private ReadOnly m_immagine As RelImmagine
+        Public ReadOnly Property Immagine As RelImmagine
 
         Public Sub New(file As String, formato As RelImmagine.RelImgFormato, dimensione As RelStileImm.RelDimImmagine,
                        larghezza As Double, altezza As Double, rel As RelRelazione)
             MyBase.New(rel)
-            m_immagine = New RelImmagine(file, formato, New RelStileImm(dimensione, larghezza, altezza))
+            Me.Immagine = New RelImmagine(file, formato, New RelStileImm(dimensione, larghezza, altezza))
         End Sub
-
-        Public ReadOnly Property Immagine As RelImmagine
-            Get
-                Return m_immagine
-            End Get
-        End Property
     End Class
 
     ''' <summary>An image: its file, the declared format (often not the real one) and its size options.</summary>
@@ -216,33 +162,15 @@ Namespace OmniaIS
             JPG
         End Enum
 
-        Private ReadOnly m_file As String
-        Private ReadOnly m_formato As RelImgFormato
-        Private ReadOnly m_stile As RelStileImm
+        Public ReadOnly Property File As String
+        Public ReadOnly Property Formato As RelImgFormato
+        Public ReadOnly Property Stile As RelStileImm
 
         Public Sub New(file As String, formato As RelImgFormato, stile As RelStileImm)
-            m_file = file
-            m_formato = formato
-            m_stile = stile
+            Me.File = file
+            Me.Formato = formato
+            Me.Stile = stile
         End Sub
-
-        Public ReadOnly Property File As String
-            Get
-                Return m_file
-            End Get
-        End Property
-
-        Public ReadOnly Property Formato As RelImgFormato
-            Get
-                Return m_formato
-            End Get
-        End Property
-
-        Public ReadOnly Property Stile As RelStileImm
-            Get
-                Return m_stile
-            End Get
-        End Property
     End Class
 
     ''' <summary>Image size options: the sizing rule and the box it refers to, in cm (callers pass the
@@ -262,35 +190,17 @@ Namespace OmniaIS
             Adatta
         End Enum
 
-        Private ReadOnly m_dimensione As RelDimImmagine
-        Private ReadOnly m_larghezza As Double
-        Private ReadOnly m_altezza As Double
-
-        Public Sub New(dimensione As RelDimImmagine, larghezza As Double, altezza As Double)
-            m_dimensione = dimensione
-            m_larghezza = larghezza
-            m_altezza = altezza
-        End Sub
-
         Public ReadOnly Property Dimensione As RelDimImmagine
-            Get
-                Return m_dimensione
-            End Get
-        End Property
-
         ''' <summary>Width of the reference box, cm.</summary>
         Public ReadOnly Property Larghezza As Double
-            Get
-                Return m_larghezza
-            End Get
-        End Property
-
         ''' <summary>Height of the reference box, cm.</summary>
         Public ReadOnly Property Altezza As Double
-            Get
-                Return m_altezza
-            End Get
-        End Property
+
+        Public Sub New(dimensione As RelDimImmagine, larghezza As Double, altezza As Double)
+            Me.Dimensione = dimensione
+            Me.Larghezza = larghezza
+            Me.Altezza = altezza
+        End Sub
     End Class
 
     ''' <summary>Text style of a run. The Boolean pair is (bold, italic); RelCarTipo.corsivo also makes the
@@ -307,11 +217,11 @@ Namespace OmniaIS
             normale
         End Enum
 
-        Private ReadOnly m_colore As Color
-        Private ReadOnly m_tipo As RelCarTipo
-        Private ReadOnly m_posizione As RelPosTesto
-        Private ReadOnly m_grassetto As Boolean
-        Private ReadOnly m_corsivo As Boolean
+        Public ReadOnly Property Colore As Color
+        Public ReadOnly Property Tipo As RelCarTipo
+        Public ReadOnly Property Posizione As RelPosTesto
+        Public ReadOnly Property Grassetto As Boolean
+        Public ReadOnly Property Corsivo As Boolean
 
         Public Sub New(grassetto As Boolean, corsivo As Boolean)
             Me.New(Color.Empty, RelCarTipo.normale, RelPosTesto.normale, grassetto, corsivo)
@@ -326,42 +236,12 @@ Namespace OmniaIS
         End Sub
 
         Public Sub New(colore As Color, tipo As RelCarTipo, posizione As RelPosTesto, grassetto As Boolean, corsivo As Boolean)
-            m_colore = colore
-            m_tipo = tipo
-            m_posizione = posizione
-            m_grassetto = grassetto
-            m_corsivo = corsivo OrElse tipo = RelCarTipo.corsivo
+            Me.Colore = colore
+            Me.Tipo = tipo
+            Me.Posizione = posizione
+            Me.Grassetto = grassetto
+            Me.Corsivo = corsivo OrElse tipo = RelCarTipo.corsivo
         End Sub
-
-        Public ReadOnly Property Colore As Color
-            Get
-                Return m_colore
-            End Get
-        End Property
-
-        Public ReadOnly Property Tipo As RelCarTipo
-            Get
-                Return m_tipo
-            End Get
-        End Property
-
-        Public ReadOnly Property Posizione As RelPosTesto
-            Get
-                Return m_posizione
-            End Get
-        End Property
-
-        Public ReadOnly Property Grassetto As Boolean
-            Get
-                Return m_grassetto
-            End Get
-        End Property
-
-        Public ReadOnly Property Corsivo As Boolean
-            Get
-                Return m_corsivo
-            End Get
-        End Property
     End Class
 
     ''' <summary>Cell style: background colour (Color.Empty means none) and alignment.</summary>

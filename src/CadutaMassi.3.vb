@@ -245,8 +245,7 @@ Partial Public Class CadutaMassi
 
         'Barriere
         Call AggiornaControlliGrigliaBarriere()
-        ' All barrier inputs start disabled; only the last branch re-enables Rn and Rt, and the
-        ' sdv and De fields stay disabled for every type.
+        ' All barrier inputs start disabled; only the last branch re-enables them, as ControllaRbBar does.
         c_bar_Rn.Enabled = False
         c_bar_Rn_sdv.Enabled = False
         c_bar_Rt.Enabled = False
@@ -268,6 +267,10 @@ Partial Public Class CadutaMassi
             rb_bar_tipo_0.Checked = False
             c_bar_Rn.Enabled = True
             c_bar_Rt.Enabled = True
+            c_bar_De.Enabled = True
+            c_bar_Rn_sdv.Enabled = True
+            c_bar_Rt_sdv.Enabled = True
+            c_bar_De_sdv.Enabled = True
         End If
         c_bar_Rn.NumValore = cm_bar_Rn
         c_bar_Rn_sdv.NumValore = cm_bar_Rn_Sdv

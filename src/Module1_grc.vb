@@ -1689,7 +1689,7 @@ Public Module Module1_grc
             Case QSceltaJw.AcquaNotevoleEDilav
                 Return 0.33
             Case QSceltaJw.AcEccezzInPiu
-                Return 1.5
+                Return 0.15
             Case QSceltaJw.AcEccInMeno
                 Return 0.55
         End Select
@@ -2016,9 +2016,9 @@ Public Module Module1_grc
 
         If f1_ok Then
 
-            ' The difference is not wrapped at 360°, so dip directions of 355° and 5° count as
-            ' 350° apart.
+            ' The difference is wrapped at 360°, so dip directions of 355° and 5° count as 10° apart.
             Dim diffAlfaBeta As Double = Math.Abs(immGiunto - immFronte)
+            If diffAlfaBeta > 180.0 Then diffAlfaBeta = 360.0 - diffAlfaBeta
 
             ' Beyond 30° of difference, F1 takes its floor value of 0.15.
             If diffAlfaBeta > 30.0 Then
@@ -2065,7 +2065,7 @@ Public Module Module1_grc
             ElseIf incgeb = 0 Then
                 F3 = -7
                 roma_F3_txt = "Discreto (inclinazione giunti  0°)"
-            ElseIf incgeb < 0 And incgeb > -10 Then
+            ElseIf incgeb < 0 And incgeb >= -10 Then
                 F3 = -50
                 roma_F3_txt = "Sfavorevole (inclinazione giunti  0° ~ -10°)"
             ElseIf incgeb < -10 Then
@@ -3238,7 +3238,7 @@ Public Module Module1_grc
             Case Is < 0.4
                 res = 10 * spaz + 6
             Case Is < 0.66
-                res = 7.752 * spaz + 5.9
+                res = 7.752 * spaz + 6.9
             Case Is < 0.94
                 res = 7.067 * spaz + 7.35
             Case Is < 1.6
@@ -3828,9 +3828,9 @@ Public Module Module1_grc
         mq = tq * SSm1_kh
         num = tq * SSm1_kv
         ' "Giu": kv·W is added to both the normal and the driving components.
-        st2d_fs_ssm_kvGiu = (c * md + (tq * Math.Cos(beta) - nq - uq * Math.Sin(beta) + ff * Math.Sin(a) + num * Math.Cos(beta) + mq * Math.Sin(beta)) * Math.Tan(phi)) / (tq * Math.Sin(beta) + uq * Math.Cos(beta) - ff * Math.Cos(a) + num * Math.Sin(beta) + mq * Math.Cos(beta))
+        st2d_fs_ssm_kvGiu = (c * md + (tq * Math.Cos(beta) - nq - uq * Math.Sin(beta) + ff * Math.Sin(a) + num * Math.Cos(beta) - mq * Math.Sin(beta)) * Math.Tan(phi)) / (tq * Math.Sin(beta) + uq * Math.Cos(beta) - ff * Math.Cos(a) + num * Math.Sin(beta) + mq * Math.Cos(beta))
         ' "Su": kv·W is taken from both the normal and the driving components.
-        st2d_fs_ssm_kvSu = (c * md + (tq * Math.Cos(beta) - nq - uq * Math.Sin(beta) + ff * Math.Sin(a) - num * Math.Cos(beta) + mq * Math.Sin(beta)) * Math.Tan(phi)) / (tq * Math.Sin(beta) + uq * Math.Cos(beta) - ff * Math.Cos(a) - num * Math.Sin(beta) + mq * Math.Cos(beta))
+        st2d_fs_ssm_kvSu = (c * md + (tq * Math.Cos(beta) - nq - uq * Math.Sin(beta) + ff * Math.Sin(a) - num * Math.Cos(beta) - mq * Math.Sin(beta)) * Math.Tan(phi)) / (tq * Math.Sin(beta) + uq * Math.Cos(beta) - ff * Math.Cos(a) - num * Math.Sin(beta) + mq * Math.Cos(beta))
     End Sub
 
     ''' <summary>

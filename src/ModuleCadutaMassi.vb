@@ -848,8 +848,8 @@ Module ModuleCadutaMAssi
           Dim dsg(-1) As CadDisegniStandard.DatiSerie
           Dim ddp(-1) As CadDisegniStandard.DatiPallino
           ReDim dsg(1)
-          dsg(0) = New CadDisegniStandard.DatiSerie(xmi.ToArray, ymi.ToArray, cm_col_grafMin, cm_col_grafMin, "Vmin", 1)
-          dsg(1) = New CadDisegniStandard.DatiSerie(xmx.ToArray, ymx.ToArray, cm_col_grafMax, cm_col_grafMax, "Vmax", 1)
+          dsg(0) = New CadDisegniStandard.DatiSerie(xmi.ToArray, ymi.ToArray, cm_col_grafMin, cm_col_grafMin, "Hmin", 1)
+          dsg(1) = New CadDisegniStandard.DatiSerie(xmx.ToArray, ymx.ToArray, cm_col_grafMax, cm_col_grafMax, "Hmax", 1)
 
           dht.Origine = New G2dPunto(Math.Min(xmi(0), xmx(0)) * 100.0, ppp.y)
 

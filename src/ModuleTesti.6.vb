@@ -505,17 +505,17 @@ Partial Module ModuleTesti
                 elemTabCel.Inserisci((m + 1).ToString)
                 'X inizio barriera
                 elemTabCel = New OmniaIS.RelTabCella(elemTabRow)
-                ' Barrier coordinates are rounded to one decimal with no unit conversion.
-                elemTabCel.Inserisci(Math.Round(cm_bar_X0(m), 1).ToString)
+                ' Barrier coordinates are divided by 100 for metres, as in the profile table.
+                elemTabCel.Inserisci(Math.Round(cm_bar_X0(m) / 100, 2).ToString)
                 'Z inizio barriera
                 elemTabCel = New OmniaIS.RelTabCella(elemTabRow)
-                elemTabCel.Inserisci(Math.Round(cm_bar_Z0(m), 1).ToString)
+                elemTabCel.Inserisci(Math.Round(cm_bar_Z0(m) / 100, 2).ToString)
                 'X fine barriera
                 elemTabCel = New OmniaIS.RelTabCella(elemTabRow)
-                elemTabCel.Inserisci(Math.Round(cm_bar_X1(m), 1).ToString)
+                elemTabCel.Inserisci(Math.Round(cm_bar_X1(m) / 100, 2).ToString)
                 'Z fine barriera
                 elemTabCel = New OmniaIS.RelTabCella(elemTabRow)
-                elemTabCel.Inserisci(Math.Round(cm_bar_Z1(m), 1).ToString)
+                elemTabCel.Inserisci(Math.Round(cm_bar_Z1(m) / 100, 2).ToString)
                 'descr. barriera
                 elemTabCel = New OmniaIS.RelTabCella(elemTabRow)
                 elemTabCel.Inserisci(cm_bar_desc(m))

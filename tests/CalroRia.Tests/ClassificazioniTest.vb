@@ -116,4 +116,26 @@ Public Class ClassificazioniTest
         Assert.Equal(-50, f3)
     End Sub
 
+    <Fact>
+    Public Sub SpaziaturaDirezioniInclinazioneEAcquaAiBordiDelleClassi()
+        ' RMR89 spacing: the 0.4-0.66 branch meets its neighbours at both ends.
+        Assert.Equal(10.0, RMR89_CalcolaP3(0.4, True), 2)
+        Assert.True(RMR89_CalcolaP3(0.399, True) <= RMR89_CalcolaP3(0.4, True))
+        Assert.Equal(12.0, RMR89_CalcolaP3(0.6599, True), 1)
+        ' SMR F1: 355° and 5° are 10° apart; F3: a difference of exactly −10° is unfavourable.
+        Dim f1, f2 As Double
+        Dim f3 As Integer = -99
+        CalcolaF(True, False, True, 355.0, 5.0, 35.0, 45.0, f1, f2, f3)
+        Assert.Equal(0.68, f1, 6)
+        Assert.Equal(-50, f3)
+        ' Q: exceptional inflow lowers Q below the dry value (27 · 0.15 = 4.05).
+        q_rqd = 90
+        q_jn_scelto = QSceltaJn.DueFam
+        q_jr_scelto = QSceltaJr.ScabriOnd
+        q_ja_scelto = QSceltaJa.ParetiNonAlt
+        q_jw_scelto = QSceltaJw.AcEccezzInPiu
+        q_srf_scelto = QSceltaSRF.BassaCop
+        Assert.Equal(4, QCalcola())
+    End Sub
+
 End Class

@@ -80,6 +80,8 @@ Public Class RelazioniTest
         Assert.Contains(Riga("1", "barriera 1", Math.Round(cm_cin_rm.DatiBarriere.MaxEcin(0) / 1000.0, 3).ToString), html)
         Dim n As String = tt.NumeroTraiettorie.ToString
         Assert.Contains(Riga("1", "barriera 1", n, n, "0", trattenuti.ToString), html)
+        ' The barrier table in metres, as the profile table: the default barrier stands at x = 12 m.
+        Assert.Contains(Riga("1", "12", (cm_bar_Z0(0) / 100).ToString, "12", (cm_bar_Z1(0) / 100).ToString), html)
         ' The check fails on energy, in red.
         Assert.Contains("Verifica della barriera (UNI 11211-4)", html)
         Assert.Contains("Esito della verifica: <span style=""font-weight: bold; color: #FF0000;"">NON VERIFICATA</span>", html)

@@ -14,12 +14,17 @@ Public Class StabilitaTest
     End Sub
 
     <Fact>
-    Public Sub Stabilita2DIlSismaRiduceLaSicurezza()
+    Public Sub Stabilita2DSismicaComeLaFormulaDelloScivolamentoPiano()
+        ' Face 50°, plane 30°, H 15 m, crack 4 m with 2.5 m of water, c 0.2, φ 32, kh 0.1, kv 0.05.
+        st2d_inc_fr = 50.0 : st2d_inc_psci = 30.0 : st2d_H = 1500.0 : st2d_Z = 400.0 : st2d_Zw = 250.0
+        st2d_c = 0.2 : st2d_phi = 32.0
         SSm1_kh = 0.1
         SSm1_kv = 0.05
         calcolaFS()
-        Assert.True(st2d_fs_ssm_kvGiu < st2d_fs)
-        Assert.True(st2d_fs_ssm_kvSu < st2d_fs)
+        ' By hand: kh·W takes kh·W·sin ψ off the normal force and adds kh·W·cos ψ to the driving one.
+        Assert.Equal(1.2846, st2d_fs, 4)
+        Assert.Equal(1.0479, st2d_fs_ssm_kvGiu, 4)
+        Assert.Equal(1.0449, st2d_fs_ssm_kvSu, 4)
     End Sub
 
     <Fact>

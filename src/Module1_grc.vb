@@ -2540,16 +2540,9 @@ Public Module Module1_grc
         fs_5 = (coe_1 * area_1 + coe_2 * area_2 + (hb_q * peso + hb_s * u_3p + forze_sp - u_1p) * Math.Tan(phi_1) + (hb_r * peso + hb_v * u_3p + forze_zp - u_2p) * Math.Tan(phi_2)) / (m_5d * peso + m_5v * u_3p + forze_5)
 
         '---orientamento dei vertici del blocco
+        ' EquilCuneo takes the vertices in either winding and reads J1 on face 1-2-3-6, as poli_1
+        ' above; swapping 1↔5 and 2↔4 would put J1's strength on J2's face, so they stay in place.
         Dim invertito As Boolean = False
-        ' The vertical component of (1→5)×(1→2) gives the winding of the vertices. When it is
-        ' negative, vertices 1↔5 and 2↔4 are swapped so EquilCuneo always gets the same
-        ' orientation.
-        Dim v15 As New G3dVettore(stc_bcn_bloc(1), stc_bcn_bloc(5))
-        Dim v12 As New G3dVettore(stc_bcn_bloc(1), stc_bcn_bloc(2))
-        Dim vn As G3dVettore = v15.ProdVett(v12)
-        If vn.w < 0 Then
-            invertito = True
-        End If
 
         '---caso 1: acqua su tutti i giunti, tiranti e forze esterne
         Dim eq1 As New EquilCuneo

@@ -31,10 +31,16 @@ Namespace OmniaIS
                 seme = CInt(DateTime.Now.Ticks Mod Integer.MaxValue)
             End If
 
+            ' the seeds of the trajectories, drawn in order from one generator seeded with the run's seed
+            Dim generatore As New Random(seme)
+            Dim semi(zone.Count - 1) As Integer
+            For i As Integer = 0 To zone.Count - 1
+                semi(i) = generatore.Next()
+            Next
             Dim traiettorie(zone.Count - 1) As DatiTraiettoria
             Dim errori(zone.Count - 1) As String
             Dim calcola = Sub(i As Integer)
-                              Dim sm As New SimulazioneMasso(md, geo, zone(i), numeri(i), SemeTraiettoria(seme, i))
+                              Dim sm As New SimulazioneMasso(md, geo, zone(i), numeri(i), semi(i))
                               Try
                                   traiettorie(i) = sm.Esegui()
                               Catch ex As Exception
@@ -56,12 +62,6 @@ Namespace OmniaIS
                 Next
             End If
             Return New DatiAnalisi(md, geo, traiettorie)
-        End Function
-
-        ''' <summary>The seed of trajectory i: the same for the same (seed, i), whatever the order of calculation.</summary>
-        Private Shared Function SemeTraiettoria(seme As Integer, i As Integer) As Integer
-            Dim s As Long = (CLng(seme) * 1000003L + CLng(i) * 7919L + 12345L) Mod Integer.MaxValue
-            Return CInt(Math.Abs(s))
         End Function
 
         ''' <summary>Translational energy (J) of a mass m (kg) at velocity v (cm/s).</summary>
@@ -647,11 +647,10 @@ Namespace OmniaIS
                 Return -1
             End Function
 
-            ''' <summary>The forest band the block is in, just ahead of p along v (-1 outside any band).</summary>
-            Private Function ChiaveForesta(p As G2dPunto, v As G2dVettore) As Integer
+            ''' <summary>The forest band the block is in, just ahead of p along v (-1 outside any band); j receives the segment there.</summary>
+            Private Function ChiaveForesta(p As G2dPunto, v As G2dVettore, Optional ByRef j As Integer = -1) As Integer
                 Dim m As Double = v.Modulo
                 Dim q As G2dPunto = If(m > 0.0, p.Traslato(0.0001 * v.u / m, 0.0001 * v.v / m), p.Traslato(0.0, -0.0001))
-                Dim j As Integer
                 Dim z As Double = m_geo.QuotaSotto(q.x, q.y, j)
                 If j < 0 Then Return -1
                 Dim h As Double = q.y - z
@@ -813,7 +812,8 @@ Namespace OmniaIS
                     Return
                 End If
                 Dim a As Double = verso * ag - res
-                If rotolamento Then a *= 5.0 / 7.0
+                ' a spinning block (ω = v/R) takes the energy of its rotation from the motion
+                If rotolamento OrElse m_op.SimulaRotolamentoDaScorrimento Then a *= 5.0 / 7.0
 
                 Dim tr As New Tratto
                 tr.P0 = p
@@ -911,12 +911,13 @@ Namespace OmniaIS
                                 Termina(TipoArresto.LimiteLaterale, tau, -1)
                             End If
                         Case TipoLinea.Foresta
-                            If ChiaveForesta(p, v) = m_chiave Then
+                            Dim jAvanti As Integer
+                            If ChiaveForesta(p, v, jAvanti) = m_chiave Then
                                 ' the band is the same on both sides: go on with the same law
                                 tauDa = tau + TauMin
                                 Continue Do
                             End If
-                            Dim ev As DatiEvento = NuovoEvento(TipoEvento.Forza, m_geo.SegmentoSotto(p), p, t, v)
+                            Dim ev As DatiEvento = NuovoEvento(TipoEvento.Forza, jAvanti, p, t, v)
                             ImpostaParametri(ev, Parametri(TerrenoSotto(p), False), -1)
                             IniziaVolo(ev, p, v, omega)
                     End Select
@@ -1161,6 +1162,8 @@ Namespace OmniaIS
                     Arresta(ev, TipoArresto.Barriera)
                 Else
                     IniziaMoto(ev, p, v1, pt.Rt * omega)
+                    ' the event keeps the barrier's own soil, not the ground's that IniziaMoto set
+                    ImpostaParametri(ev, pt, -1)
                 End If
             End Sub
 

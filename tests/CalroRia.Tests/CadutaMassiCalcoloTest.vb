@@ -157,4 +157,48 @@ Public Class CadutaMassiCalcoloTest
         Assert.NotEqual(xEnergia, xVelocita)
     End Sub
 
+    <Fact>
+    Public Sub OriginiEnergiaBarriereEForesteNeiCasiLimite()
+        ' Scattered origins on a release line are random, not at a fixed step along it.
+        cm_zd_X0(0) = 0 : cm_zd_X1(0) = 400 : cm_zd_Z0(0) = 1050 : cm_zd_Z1(0) = 1050
+        cm_opz_scarto = 1
+        EseguiCalcolo(Nothing)
+        Dim tt = cm_cin_rm.DatiTraiettorie
+        Dim passi = Enumerable.Range(0, tt.NumeroTraiettorie - 1).Select(Function(i) Math.Round(((tt(i + 1)(0).Punto.x - tt(i)(0).Punto.x) Mod 400 + 400) Mod 400)).Distinct()
+        Assert.True(passi.Count() > 1)
+
+        ' Sliding with "Simula rotol.": an 80 cm block from rest on a 45° face with δ 5° gains no energy.
+        Profilo(0, 2000, 2000, 0, 5000, 0)
+        MassoSingolo(200, 1800, 0)
+        cm_zd_di_d(0) = 80 : cm_ter_De(0) = 5 : cm_opz_modrs = 0 : cm_opz_modrs0_sr = True
+        EseguiCalcolo(Nothing)
+        Dim m As Double = cm_cin_rm.DatiTraiettorie(0).Masso.Massa
+        For t As Double = 0.1 To cm_cin_rm.DatiTraiettorie(0)(1).Tempo Step 0.1
+            Dim p As G2dPunto, v As G2dVettore, w, eTr, eRot As Double, iev As Integer
+            cm_cin_rm.PuntoSuTraiettoria(0, t, p, v, w, eTr, eRot, iev)
+            Assert.True(eRot > 0 AndAlso eTr + eRot <= m * 9.81 * (1800 - p.y) / 100 + 0.001)
+        Next
+
+        ' A rebound on an elastic barrier records the barrier's Rn and Rt, not the ground's.
+        Profilo(0, 0, 5000, 0)
+        MassoSingolo(1300, 300, 1000)
+        cm_ter_Rn(0) = 0.3 : cm_ter_Rt(0) = 0.7
+        cm_bar_num = 1 : cm_bar_tipo = 1 : cm_bar_Rn = 1 : cm_bar_Rt = 1
+        cm_bar_X0(0) = 1500 : cm_bar_Z0(0) = 0 : cm_bar_X1(0) = 1500 : cm_bar_Z1(0) = 400
+        EseguiCalcolo(Nothing)
+        Dim urto = cm_cin_rm.DatiTraiettorie(0)(1)
+        Assert.Equal(TipoEvento.Barriera, urto.Tipo)
+        Assert.Equal({1.0, 1.0}, {urto.ParamRn, urto.ParamRt})
+
+        ' A block entering a forest band at a profile vertex gets the event of the segment it enters.
+        Profilo(0, 0, 1000, 0, 3000, 0)
+        cm_vrs_PunFor(1) = 1 : cm_for_hz(1) = 500
+        MassoSingolo(800, 300, 500)
+        EseguiCalcolo(Nothing)
+        Dim bosco = cm_cin_rm.DatiTraiettorie(0)(1)
+        Assert.Equal(TipoEvento.Forza, bosco.Tipo)
+        Assert.Equal(1000.0, bosco.Punto.x, 3)
+        Assert.Equal(1, bosco.IndiceA)
+    End Sub
+
 End Class

@@ -53,6 +53,32 @@ Public Class CuneoTest
     End Sub
 
     <Fact>
+    Public Sub OgniGiuntoResisteSullaSuaFacciaInEntrambiIVersi()
+        ' J1 45/130 φ35 and J2 60/240 φ25 under a face 65/185 and a top 12/195, dry, no cohesion, no crack;
+        ' then the same wedge with the joints named the other way, which turns the winding of its vertices.
+        stc_jfr_dip = 65 : stc_jfr_dipdir = 185
+        stc_js_dip = 12 : stc_js_dipdir = 195
+        stc_jtr_presente = 0
+        stc_j1_coe = 0 : stc_j2_coe = 0
+        stc_gr = 0.0026 : stc_gw = 0.00098
+        stc_volume = 1.0E+10
+        stc_j1_dip = 45 : stc_j1_dipdir = 130 : stc_j1_phi = 35
+        stc_j2_dip = 60 : stc_j2_dipdir = 240 : stc_j2_phi = 25
+        Blocco(-2706.7145, 1726.9926, 3183.5531, -565.9471, 5744.8213, 4126.2405, -565.9471, 5744.8213, 4126.2405,
+               -565.9471, 5744.8213, 4126.2405, 1399.4179, 1446.5376, 3351.8653, 0, 0, 0)
+        FsCuneoCompleto(3000, 0)
+        ' Hoek and Bray's wedge by hand: A·tan φA + B·tan φB = 1.1069.
+        Assert.Equal(1.107, stc_fs_compl_3, 3)
+
+        stc_j1_dip = 60 : stc_j1_dipdir = 240 : stc_j1_phi = 25
+        stc_j2_dip = 45 : stc_j2_dipdir = 130 : stc_j2_phi = 35
+        Blocco(1399.4179, 1446.5376, 3351.8653, -565.9471, 5744.8213, 4126.2405, -565.9471, 5744.8213, 4126.2405,
+               -565.9471, 5744.8213, 4126.2405, -2706.7145, 1726.9926, 3183.5531, 0, 0, 0)
+        FsCuneoCompleto(3000, 0)
+        Assert.Equal(1.107, stc_fs_compl_3, 3)
+    End Sub
+
+    <Fact>
     Public Sub EliminaTiranteEForzaSpostaIlResto()
         stc_tir_num = 3
         stc_tir_int(0) = 10 : stc_tir_int(1) = 20 : stc_tir_int(2) = 30

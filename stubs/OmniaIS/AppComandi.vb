@@ -31,22 +31,14 @@ Namespace OmniaIS
         Public Class AppComandoEventArgs
             Inherits EventArgs
 
-            ''' <summary>The command that has finished.</summary>
-            Public ReadOnly Property Comando As AppComando
-
             Friend Sub New(cmd As AppComando)
-                Comando = cmd
             End Sub
         End Class
 
         Public Class AppRichiestaEventArgs
             Inherits EventArgs
 
-            ''' <summary>What the command waits for.</summary>
-            Public ReadOnly Property Richiesta As String
-
             Friend Sub New(testo As String)
-                Richiesta = testo
             End Sub
         End Class
 

@@ -11,7 +11,6 @@ Namespace OmniaIS
     ''' refuses it, and the cell shows its previous value and the refusal is signalled as GriSegnala says. When the
     ''' handler itself writes that cell or rebuilds the grid, what the handler wrote stands. Handlers may rebuild and
     ''' refill the grid from inside its own events.
-    ''' ScriviCellaUtente, ScegliElencoUtente and ScegliColoreUtente run the same path as the user's edits.
     ''' </summary>
     Public Class CtrGriStringhe
         Inherits UserControl
@@ -305,7 +304,7 @@ Namespace OmniaIS
             AddHandler m_lampo.Tick, AddressOf Lampo_Tick
         End Sub
 
-#Region "Layout and values"
+#Region "Disposizione e valori"
 
         ''' <summary>
         ''' Empties the grid and gives it nRighe rows and nColonne columns with new titles (text columns, no title).
@@ -463,26 +462,7 @@ Namespace OmniaIS
 
 #End Region
 
-#Region "Test hooks: the user's edits"
-
-        ''' <summary>Test hook: what typing testo in cell (r, c) and confirming it does (text and number cells).</summary>
-        Public Sub ScriviCellaUtente(r As Integer, c As Integer, testo As String)
-            ModificaDaUtente(r, c, testo, -1, Color.Empty)
-        End Sub
-
-        ''' <summary>Test hook: what choosing item indice in the list of cell (r, c) does.</summary>
-        Public Sub ScegliElencoUtente(r As Integer, c As Integer, indice As Integer)
-            ModificaDaUtente(r, c, Nothing, indice, Color.Empty)
-        End Sub
-
-        ''' <summary>Test hook: what choosing colore in FrmColore for cell (r, c) does.</summary>
-        Public Sub ScegliColoreUtente(r As Integer, c As Integer, colore As Color)
-            ModificaDaUtente(r, c, Nothing, -1, colore)
-        End Sub
-
-#End Region
-
-#Region "The user's edits"
+#Region "Modifiche dell'utente"
 
         ''' <summary>
         ''' The one path of every user edit: builds the new value, raises ISGriTextChanging, then stores the value or
@@ -700,7 +680,7 @@ Namespace OmniaIS
 
 #End Region
 
-#Region "Showing"
+#Region "Visualizzazione"
 
         ''' <summary>Raises m_codice until the result is disposed: what the grid then writes into the DataGridView is not the user's.</summary>
         Private Function DaCodice() As IDisposable

@@ -10,7 +10,6 @@ Namespace OmniaIS
     ''' handler that sets ConsentiModifica = False refuses it, and the box shows the previous value again and signals
     ''' the refusal; otherwise NumValore takes the value and ISNumTextChanged is raised. Text that is not a number is
     ''' refused the same way without an event. Escape restores the shown value. A value set by code raises no event.
-    ''' ImpostaTestoUtente runs the same path as typing a text and pressing Enter.
     ''' </summary>
     Public Class CtrNumero
         Inherits UserControl
@@ -123,14 +122,6 @@ Namespace OmniaIS
                 m_segnala = value
             End Set
         End Property
-
-        ''' <summary>
-        ''' Test hook: does what typing testo in the box and pressing Enter does (same checks, events and signalling).
-        ''' </summary>
-        Public Sub ImpostaTestoUtente(testo As String)
-            m_testo.Text = testo
-            Conferma()
-        End Sub
 
         ''' <summary>Writes the value in the shown unit (the rounding of the options applies) and the unit symbol.</summary>
         Private Sub Mostra()

@@ -19,25 +19,15 @@ Namespace OmniaIS
 
     ''' <summary>Collects the messages of a job and tells whoever listens.</summary>
     Public Class MsgAscoltatore
-        Private ReadOnly m_messaggi As New List(Of String)
-
         Public Event MessaggioRicevuto(testo As String, tipo As Msg.TipoMessaggio)
 
         Public Sub Messaggio(testo As String, tipo As Msg.TipoMessaggio)
-            m_messaggi.Add(testo)
             RaiseEvent MessaggioRicevuto(testo, tipo)
         End Sub
-
-        Public ReadOnly Property Messaggi As IList(Of String)
-            Get
-                Return m_messaggi.AsReadOnly()
-            End Get
-        End Property
     End Class
 
     ''' <summary>Collects the errors of a job; each one is also passed on as a message of kind ErrGrave.</summary>
     Public Class ErrAscoltatore
-        Private ReadOnly m_errori As New List(Of String)
         Private ReadOnly m_msg As MsgAscoltatore
 
         Public Sub New()
@@ -48,15 +38,8 @@ Namespace OmniaIS
         End Sub
 
         Public Sub Errore(testo As String, livello As Err.LivelloErrore)
-            m_errori.Add(testo)
             If m_msg IsNot Nothing Then m_msg.Messaggio(testo, Msg.TipoMessaggio.ErrGrave)
         End Sub
-
-        Public ReadOnly Property Errori As IList(Of String)
-            Get
-                Return m_errori.AsReadOnly()
-            End Get
-        End Property
     End Class
 
     ''' <summary>What a job receives: where to send its messages and its errors.</summary>
@@ -79,7 +62,6 @@ Namespace OmniaIS
 
         Public Enum OpzioniChiusura
             Modale
-            Automatica
         End Enum
 
         Private ReadOnly m_msg As New MsgAscoltatore
@@ -141,7 +123,7 @@ Namespace OmniaIS
             Catch ex As Exception
                 m_err.Errore(ex.Message, Err.LivelloErrore.Normale)
             End Try
-            If MsgOpzioniChiusura = OpzioniChiusura.Automatica OrElse m_gravi = 0 Then
+            If m_gravi = 0 Then
                 Close()
             Else
                 m_lista.Visible = True

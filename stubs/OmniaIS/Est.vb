@@ -7,7 +7,6 @@ Namespace OmniaIS
     Public Class Est
         Public Enum LivelloProtezione
             LivelloSviluppo
-            LivelloUtente
         End Enum
     End Class
 
@@ -17,17 +16,11 @@ Namespace OmniaIS
     ''' </summary>
     Partial Public Class EstDatiProgramma
 
-        Private ReadOnly m_protezione As Est.LivelloProtezione
-        Private ReadOnly m_moduli As OmniaIS03.Chiave.IndiceModulo()
-        Private m_demo As Boolean = True
 
         Public Sub New(ByVal nome As String, ByVal protezione As Est.LivelloProtezione, ByVal titolo As String,
                        ByVal sigla As String, ByVal estensione As String, ByVal sottotitolo As String,
                        ByVal versione As String, ByVal moduli As OmniaIS03.Chiave.IndiceModulo(), ByVal codice As String)
-            m_protezione = protezione
-            m_moduli = moduli
             TitoloProg = titolo
-            Sigla = sigla
             Estensione = estensione
             Release = versione
             CodiceLingua = "it"
@@ -41,7 +34,6 @@ Namespace OmniaIS
         End Sub
 
         Public ReadOnly Property TitoloProg As String
-        Public ReadOnly Property Sigla As String
         Public ReadOnly Property Estensione As String
         Public ReadOnly Property Release As String
         Public Property CodiceLingua As String
@@ -54,14 +46,7 @@ Namespace OmniaIS
         Public Property DatiCmd As String
 
         ''' <summary>True while no protection key enables the full program.</summary>
-        Public Property DemoAttiva As Boolean
-            Get
-                Return m_demo
-            End Get
-            Set(value As Boolean)
-                m_demo = value
-            End Set
-        End Property
+        Public ReadOnly Property DemoAttiva As Boolean = True
 
         ''' <summary>
         ''' The licence check made at start-up: it looks for the protection key of the program's modules. No key can be

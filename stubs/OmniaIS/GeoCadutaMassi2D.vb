@@ -10,7 +10,7 @@ Namespace OmniaIS
     ''' </summary>
     Partial Public Class GeoCadutaMassi2D
 
-#Region "Enums"
+#Region "Enumerazioni"
 
         ''' <summary>Kind of event. Two names are kept where the callers use two.</summary>
         Public Enum TipoEvento
@@ -101,7 +101,7 @@ Namespace OmniaIS
 
 #End Region
 
-#Region "Input classes"
+#Region "Classi dei dati"
 
         ''' <summary>A soil type. Rn, Rt restitution coefficients; Delta friction angle (°); Mu rolling coefficient; Sr roughness (cm).</summary>
         Public Class DatiTerreno
@@ -353,7 +353,7 @@ Namespace OmniaIS
 
 #End Region
 
-#Region "Model"
+#Region "Modello"
 
         Private ReadOnly m_terreni As New List(Of DatiTerreno)
         Private ReadOnly m_foreste As New List(Of DatiForesta)

@@ -82,7 +82,7 @@ Namespace OmniaIS
             Next
         End Sub
 
-#Region "Random numbers"
+#Region "Numeri casuali"
 
         ''' <summary>Uniform and normal samples from one generator (one per trajectory).</summary>
         Friend NotInheritable Class Casuale
@@ -117,7 +117,7 @@ Namespace OmniaIS
 
 #End Region
 
-#Region "Motion law"
+#Region "Legge del moto"
 
         ''' <summary>
         ''' Closed-form motion from a start state: constant acceleration A with linear drag rates Kx, Ky
@@ -276,14 +276,6 @@ Namespace OmniaIS
                 Return 0.5 * (ta + tb)
             End Function
 
-            ''' <summary>The same law started at τ (the motion is autonomous).</summary>
-            Public Function Da(tau As Double) As Tratto
-                Dim t As Tratto = DirectCast(MemberwiseClone(), Tratto)
-                t.P0 = Posizione(tau)
-                t.V0 = Velocita(tau)
-                t.Omega0 = Omega(tau)
-                Return t
-            End Function
         End Class
 
         Friend Enum TipoLinea
@@ -333,7 +325,7 @@ Namespace OmniaIS
 
 #End Region
 
-#Region "Geometry"
+#Region "Geometria"
 
         ''' <summary>
         ''' The profile and the barriers prepared for the calculation. Segment j goes from A(j) to B(j),
@@ -450,7 +442,7 @@ Namespace OmniaIS
 
 #End Region
 
-#Region "One trajectory"
+#Region "Una traiettoria"
 
         ''' <summary>Soil parameters in force at an event.</summary>
         Friend Structure ParametriTerreno
@@ -523,7 +515,7 @@ Namespace OmniaIS
                 Return EnergiaRotazione(m_j, omega)
             End Function
 
-#Region "Set-up"
+#Region "Preparazione"
 
             Private Sub PreparaMasso(numero As Integer)
                 Dim zd As DatiPuntoDisgaggio = m_md.PuntoDisgaggio(m_zona)
@@ -660,7 +652,7 @@ Namespace OmniaIS
 
 #End Region
 
-#Region "Events"
+#Region "Eventi"
 
             Private Function NuovoEvento(tipo As TipoEvento, indice As Integer, p As G2dPunto, t As Double, vPrima As G2dVettore) As DatiEvento
                 Dim ev As New DatiEvento
@@ -746,7 +738,7 @@ Namespace OmniaIS
 
 #End Region
 
-#Region "Start of a motion"
+#Region "Inizio di un moto"
 
             ''' <summary>Flight from p with velocity v: free, or slowed inside a forest band.</summary>
             Private Sub IniziaVolo(ev As DatiEvento, p As G2dPunto, v As G2dVettore, omega As Double)
@@ -852,7 +844,7 @@ Namespace OmniaIS
 
 #End Region
 
-#Region "Run"
+#Region "Esecuzione"
 
             Public Function Esegui() As DatiTraiettoria
                 m_tr.Attiva = True
@@ -1067,7 +1059,7 @@ Namespace OmniaIS
 
 #End Region
 
-#Region "Impacts"
+#Region "Impatti"
 
             ''' <summary>Impact on segment j: classic Rn/Rt or CRSP, then flight or contact motion.</summary>
             Private Sub ImpattoTerreno(j As Integer, p As G2dPunto, v As G2dVettore, omega As Double, t As Double)

@@ -215,7 +215,7 @@ Namespace OmniaIS
             elemP.Inserisci(TestoEsito(ok, en).ToUpper, StileEsito(ok))
         End Sub
 
-#Region "Helpers"
+#Region "Funzioni di supporto"
 
         Private Shared Function Inglese(orl As OpzRelazione) As Boolean
             Return String.Compare(orl.CodiceLingua, "en", True) = 0

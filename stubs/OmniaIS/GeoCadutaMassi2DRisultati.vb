@@ -4,7 +4,7 @@ Namespace OmniaIS
 
     Partial Public Class GeoCadutaMassi2D
 
-#Region "Trajectories"
+#Region "Traiettorie"
 
         ''' <summary>
         ''' An event of a trajectory. Values with 0 are just before the event, with 1 just after it
@@ -120,7 +120,7 @@ Namespace OmniaIS
 
 #End Region
 
-#Region "Sections"
+#Region "Sezioni"
 
         ''' <summary>
         ''' A vertical section at X: the number of active trajectories crossing it and the extremes of
@@ -180,7 +180,7 @@ Namespace OmniaIS
 
 #End Region
 
-#Region "Barriers"
+#Region "Barriere"
 
         ''' <summary>A block reaching a barrier: an impact, or a flight over its top.</summary>
         Public Class PassaggioBarriera
@@ -343,7 +343,7 @@ Namespace OmniaIS
 
 #End Region
 
-#Region "Segments"
+#Region "Segmenti"
 
         ''' <summary>
         ''' Extremes over the segments of one soil: TrMaxEcin (J) and TrMaxHpr (cm) of the blocks passing
@@ -371,25 +371,6 @@ Namespace OmniaIS
                 m_seg = segmenti
                 m_gruppi = gruppi
             End Sub
-
-            Public ReadOnly Property NumeroSegmenti As Integer
-                Get
-                    Return m_seg.Length
-                End Get
-            End Property
-
-            Public ReadOnly Property Segmento(j As Integer) As DatiGruppoTerreno
-                Get
-                    Return m_seg(j)
-                End Get
-            End Property
-
-            ''' <summary>Number of soils (the model's soils, barrier soils included).</summary>
-            Public ReadOnly Property NumeroGruppi As Integer
-                Get
-                    Return m_gruppi.Length
-                End Get
-            End Property
 
             Public ReadOnly Property GruppoTerreno(iTer As Integer) As DatiGruppoTerreno
                 Get
@@ -451,12 +432,6 @@ Namespace OmniaIS
                 End Get
             End Property
 
-            Friend ReadOnly Property Geo As Geometria
-                Get
-                    Return m_geo
-                End Get
-            End Property
-
             Public ReadOnly Property DatiTraiettorie As DatiTraiettorie
                 Get
                     Return m_traiettorie
@@ -482,7 +457,7 @@ Namespace OmniaIS
                 End Get
             End Property
 
-#Region "Extremes over the trajectories"
+#Region "Estremi sulle traiettorie"
 
             ''' <summary>Over all trajectories: the trajectory, event and value of the largest and of the smallest value (-1 and NaN without trajectories).</summary>
             Private Class Estremi
@@ -545,7 +520,7 @@ Namespace OmniaIS
 
 #End Region
 
-#Region "Motion at a time"
+#Region "Moto a un istante"
 
             ''' <summary>
             ''' State of trajectory itr at time t: position p, velocity v, angular velocity w (rad/s),
@@ -610,7 +585,7 @@ Namespace OmniaIS
 
 #End Region
 
-#Region "Statistics"
+#Region "Statistiche"
 
             ''' <summary>Impacts (and, with RisultatiBarriereSuVersante, fly-overs) of the active trajectories on each barrier.</summary>
             Public Function CalcolaBarriere(err As ErrAscoltatore) As Boolean

@@ -219,7 +219,6 @@ Namespace OmniaIS
 
         Public ReadOnly Property Colore As Color
         Public ReadOnly Property Tipo As RelCarTipo
-        Public ReadOnly Property Posizione As RelPosTesto
         Public ReadOnly Property Grassetto As Boolean
         Public ReadOnly Property Corsivo As Boolean
 
@@ -238,7 +237,6 @@ Namespace OmniaIS
         Public Sub New(colore As Color, tipo As RelCarTipo, posizione As RelPosTesto, grassetto As Boolean, corsivo As Boolean)
             Me.Colore = colore
             Me.Tipo = tipo
-            Me.Posizione = posizione
             Me.Grassetto = grassetto
             Me.Corsivo = corsivo OrElse tipo = RelCarTipo.corsivo
         End Sub

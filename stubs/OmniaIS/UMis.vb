@@ -69,8 +69,6 @@ Namespace OmniaIS
             Private m_metodo As MetodoArrotondamento
             Private ReadOnly m_decimali As Integer
             Private ReadOnly m_cifre As Integer
-            Private ReadOnly m_limite As Integer
-            Private ReadOnly m_warning As ModoWarning
 
             ''' <summary>
             ''' Options: rounding method, number of decimals, number of significant digits, a limit (-1 = none; kept,
@@ -80,8 +78,6 @@ Namespace OmniaIS
                 m_metodo = metodo
                 m_decimali = Math.Max(0, Math.Min(15, decimali))
                 m_cifre = Math.Max(1, Math.Min(15, cifre))
-                m_limite = limite
-                m_warning = warning
             End Sub
 
             Public Property Arrotondamento As MetodoArrotondamento
@@ -169,9 +165,6 @@ Namespace OmniaIS
             End Sub
         End Structure
 
-        Private ReadOnly m_nome As String
-        Private ReadOnly m_dimensione As UMis.Dimensione
-        Private ReadOnly m_tipo As UMis.TipoDimensione
         Private ReadOnly m_fattore As Decimal
         Private ReadOnly m_unita As Unita()
 
@@ -179,9 +172,6 @@ Namespace OmniaIS
         ''' A quantity of the given dimension. The factor multiplies every unit's worth (always 1 in the callers).
         ''' </summary>
         Public Sub New(nome As String, dimensione As UMis.Dimensione, tipo As UMis.TipoDimensione, fattore As Double)
-            m_nome = nome
-            m_dimensione = dimensione
-            m_tipo = tipo
             m_fattore = CDec(fattore)
             If tipo = UMis.TipoDimensione.Nessuna_Dimensione OrElse tipo = UMis.TipoDimensione.Adimensionale Then
                 m_unita = {New Unita("", 1D)}

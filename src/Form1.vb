@@ -3,40 +3,23 @@
 ''' rock-fall window.
 ''' </summary>
 Public Class Form1
-    Inherits Form
 
-    Private ReadOnly MenuPrincipale As New MenuStrip
-    Private ReadOnly OpenFileDialog1 As New OpenFileDialog
-    Private ReadOnly SaveFileDialog1 As New SaveFileDialog
     Private m_cadutaMassi As CadutaMassi
 
-    Public Sub New()
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Text = g_dp.TitoloProg
-        Size = New Size(800, 600)
-        Dim menuFile As New ToolStripMenuItem("File")
-        menuFile.DropDownItems.Add("Nuovo", Nothing, AddressOf Nuovo_Click)
-        menuFile.DropDownItems.Add("Apri...", Nothing, AddressOf Apri_Click)
-        menuFile.DropDownItems.Add("Salva", Nothing, AddressOf Salva_Click)
-        menuFile.DropDownItems.Add("Salva con nome...", Nothing, AddressOf SalvaConNome_Click)
-        menuFile.DropDownItems.Add(New ToolStripSeparator)
-        menuFile.DropDownItems.Add("Esci", Nothing, AddressOf Esci_Click)
-        MenuPrincipale.Items.Add(menuFile)
-        MenuPrincipale.Items.Add("Relazione", Nothing, AddressOf Relazione_Click)
-        MenuPrincipale.Items.Add("Caduta massi", Nothing, AddressOf CadutaMassi_Click)
-        Controls.Add(MenuPrincipale)
-        MainMenuStrip = MenuPrincipale
     End Sub
 
     Private Function FiltroProgetto() As String
         Return "File " & g_dp.TitoloProg & " (*." & g_dp.Estensione & ")|*." & g_dp.Estensione
     End Function
 
-    Private Sub Nuovo_Click(sender As Object, e As EventArgs)
+    Private Sub NuovoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NuovoToolStripMenuItem.Click
         ResetTutto()
         AggiornaCadutaMassi()
     End Sub
 
-    Private Sub Apri_Click(sender As Object, e As EventArgs)
+    Private Sub ApriToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ApriToolStripMenuItem.Click
         OpenFileDialog1.Filter = FiltroProgetto()
         If OpenFileDialog1.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
         FileApri(OpenFileDialog1.FileName)
@@ -44,23 +27,26 @@ Public Class Form1
         AggiornaCadutaMassi()
     End Sub
 
-    ''' <summary>An open rock-fall window shows the data that a new or opened project brings.</summary>
+    ''' <summary>An open rock-fall window shows the data that a new or opened project brings, and no results.</summary>
     Private Sub AggiornaCadutaMassi()
         If m_cadutaMassi Is Nothing OrElse m_cadutaMassi.IsDisposed Then Exit Sub
+        m_cadutaMassi.c_ristra.MasDati = cm_cin_rm
+        m_cadutaMassi.c_risbar.MasDati = cm_cin_rm
+        m_cadutaMassi.c_rissez.MasDati = cm_cin_rm
         m_cadutaMassi.AggiornaTuttoCM()
         m_cadutaMassi.RidisegnaTutto()
     End Sub
 
-    Private Sub Salva_Click(sender As Object, e As EventArgs)
+    Private Sub SalvaToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SalvaToolStripMenuItem.Click
         ' A project that was never saved has only the default name, without a folder.
         If IO.Path.IsPathRooted(g_dp.NomeFile) Then
             FileSalva(g_dp.NomeFile)
         Else
-            SalvaConNome_Click(sender, e)
+            SalvaConNomeToolStripMenuItem_Click(sender, e)
         End If
     End Sub
 
-    Private Sub SalvaConNome_Click(sender As Object, e As EventArgs)
+    Private Sub SalvaConNomeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SalvaConNomeToolStripMenuItem.Click
         ' The report shares this dialog and sets its own filter.
         SaveFileDialog1.Filter = FiltroProgetto()
         SaveFileDialog1.DefaultExt = g_dp.Estensione
@@ -70,17 +56,17 @@ Public Class Form1
         FileSalva(g_dp.NomeFile)
     End Sub
 
-    Private Sub Relazione_Click(sender As Object, e As EventArgs)
+    Private Sub RelazioneToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RelazioneToolStripMenuItem.Click
         g_dp.ProgSalvaRelazione(SaveFileDialog1, AddressOf CreaRelazioneTotale, True, True, "")
     End Sub
 
-    Private Sub CadutaMassi_Click(sender As Object, e As EventArgs)
+    Private Sub CadutaMassiToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CadutaMassiToolStripMenuItem.Click
         If m_cadutaMassi Is Nothing OrElse m_cadutaMassi.IsDisposed Then m_cadutaMassi = New CadutaMassi
         m_cadutaMassi.Show()
         m_cadutaMassi.BringToFront()
     End Sub
 
-    Private Sub Esci_Click(sender As Object, e As EventArgs)
+    Private Sub EsciToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EsciToolStripMenuItem.Click
         Close()
     End Sub
 

@@ -822,6 +822,8 @@ Public Module Module1_grc
         s_poli = ""
         s_giaciture = ""
         s_densita = ""
+        ' The rock-fall results belong to the analysis, not to the project.
+        cm_cin_rm = Nothing
         '
     End Sub
 

@@ -41,14 +41,19 @@ Public Class ClassificazioniTest
         Assert.True(rmr89_compilato)
     End Sub
 
-    <Fact>
-    Public Sub QDiBartonEClasse()
+    ''' <summary>RQD 90, two joint sets, rough undulating joints, unaltered walls, low cover; the water as given.</summary>
+    Private Shared Sub DatiQ(jw As QSceltaJw)
         q_rqd = 90
         q_jn_scelto = QSceltaJn.DueFam
         q_jr_scelto = QSceltaJr.ScabriOnd
         q_ja_scelto = QSceltaJa.ParetiNonAlt
-        q_jw_scelto = QSceltaJw.SenzaA
+        q_jw_scelto = jw
         q_srf_scelto = QSceltaSRF.BassaCop
+    End Sub
+
+    <Fact>
+    Public Sub QDiBartonEClasse()
+        DatiQ(QSceltaJw.SenzaA)
         Dim q As Integer = QCalcola()
         ' 90 / 4 · 3 / 1 · 1 / 2.5 = 27
         Assert.Equal(27, q)
@@ -129,12 +134,7 @@ Public Class ClassificazioniTest
         Assert.Equal(0.68, f1, 6)
         Assert.Equal(-50, f3)
         ' Q: exceptional inflow lowers Q below the dry value (27 · 0.15 = 4.05).
-        q_rqd = 90
-        q_jn_scelto = QSceltaJn.DueFam
-        q_jr_scelto = QSceltaJr.ScabriOnd
-        q_ja_scelto = QSceltaJa.ParetiNonAlt
-        q_jw_scelto = QSceltaJw.AcEccezzInPiu
-        q_srf_scelto = QSceltaSRF.BassaCop
+        DatiQ(QSceltaJw.AcEccezzInPiu)
         Assert.Equal(4, QCalcola())
     End Sub
 

@@ -2543,23 +2543,14 @@ Public Module Module1_grc
 
         '---orientamento dei vertici del blocco
         ' EquilCuneo takes the vertices in either winding and reads J1 on face 1-2-3-6, as poli_1
-        ' above; swapping 1↔5 and 2↔4 would put J1's strength on J2's face, so they stay in place.
-        Dim invertito As Boolean = False
+        ' above; swapping 1↔5 and 2↔4 would put J1's strength on J2's face, so they go in as they are.
 
         '---caso 1: acqua su tutti i giunti, tiranti e forze esterne
         Dim eq1 As New EquilCuneo
-        ' Vertices 3 and 6 stay in place in both orientations.
-        If invertito Then
-            eq1.Vertice1 = stc_bcn_bloc(5)
-            eq1.Vertice2 = stc_bcn_bloc(4)
-            eq1.Vertice4 = stc_bcn_bloc(2)
-            eq1.Vertice5 = stc_bcn_bloc(1)
-        Else
-            eq1.Vertice1 = stc_bcn_bloc(1)
-            eq1.Vertice2 = stc_bcn_bloc(2)
-            eq1.Vertice4 = stc_bcn_bloc(4)
-            eq1.Vertice5 = stc_bcn_bloc(5)
-        End If
+        eq1.Vertice1 = stc_bcn_bloc(1)
+        eq1.Vertice2 = stc_bcn_bloc(2)
+        eq1.Vertice4 = stc_bcn_bloc(4)
+        eq1.Vertice5 = stc_bcn_bloc(5)
         eq1.Vertice3 = stc_bcn_bloc(3)
         eq1.Vertice6 = stc_bcn_bloc(6)
         ' Case 1: full water on J1, J2 and the tension crack, with bolts and external forces.
@@ -2616,17 +2607,10 @@ Public Module Module1_grc
         '---caso 2: acqua solo nel giunto di trazione
         Dim eq2 As New EquilCuneo
         ' Case 2: water only in the tension crack; no bolts and no external forces.
-        If invertito Then
-            eq2.Vertice1 = stc_bcn_bloc(5)
-            eq2.Vertice2 = stc_bcn_bloc(4)
-            eq2.Vertice4 = stc_bcn_bloc(2)
-            eq2.Vertice5 = stc_bcn_bloc(1)
-        Else
-            eq2.Vertice1 = stc_bcn_bloc(1)
-            eq2.Vertice2 = stc_bcn_bloc(2)
-            eq2.Vertice4 = stc_bcn_bloc(4)
-            eq2.Vertice5 = stc_bcn_bloc(5)
-        End If
+        eq2.Vertice1 = stc_bcn_bloc(1)
+        eq2.Vertice2 = stc_bcn_bloc(2)
+        eq2.Vertice4 = stc_bcn_bloc(4)
+        eq2.Vertice5 = stc_bcn_bloc(5)
         eq2.Vertice3 = stc_bcn_bloc(3)
         eq2.Vertice6 = stc_bcn_bloc(6)
         ' Water coefficients are multipliers from 0 to 1: J1/J2 dry, crack full.
@@ -2667,17 +2651,10 @@ Public Module Module1_grc
         '---caso 3: senza acqua
         Dim eq3 As New EquilCuneo
         ' Case 3: fully dry, with no bolts and no external forces.
-        If invertito Then
-            eq3.Vertice1 = stc_bcn_bloc(5)
-            eq3.Vertice2 = stc_bcn_bloc(4)
-            eq3.Vertice4 = stc_bcn_bloc(2)
-            eq3.Vertice5 = stc_bcn_bloc(1)
-        Else
-            eq3.Vertice1 = stc_bcn_bloc(1)
-            eq3.Vertice2 = stc_bcn_bloc(2)
-            eq3.Vertice4 = stc_bcn_bloc(4)
-            eq3.Vertice5 = stc_bcn_bloc(5)
-        End If
+        eq3.Vertice1 = stc_bcn_bloc(1)
+        eq3.Vertice2 = stc_bcn_bloc(2)
+        eq3.Vertice4 = stc_bcn_bloc(4)
+        eq3.Vertice5 = stc_bcn_bloc(5)
         eq3.Vertice3 = stc_bcn_bloc(3)
         eq3.Vertice6 = stc_bcn_bloc(6)
         eq3.CoefficienteAcquaJ1J2 = 0
@@ -2717,17 +2694,10 @@ Public Module Module1_grc
         '---caso 4: acqua nel giunto di trazione, tiranti e forze esterne
         Dim eq4 As New EquilCuneo
         ' Case 4: crack water with bolts and external forces; J1 and J2 are dry.
-        If invertito Then
-            eq4.Vertice1 = stc_bcn_bloc(5)
-            eq4.Vertice2 = stc_bcn_bloc(4)
-            eq4.Vertice4 = stc_bcn_bloc(2)
-            eq4.Vertice5 = stc_bcn_bloc(1)
-        Else
-            eq4.Vertice1 = stc_bcn_bloc(1)
-            eq4.Vertice2 = stc_bcn_bloc(2)
-            eq4.Vertice4 = stc_bcn_bloc(4)
-            eq4.Vertice5 = stc_bcn_bloc(5)
-        End If
+        eq4.Vertice1 = stc_bcn_bloc(1)
+        eq4.Vertice2 = stc_bcn_bloc(2)
+        eq4.Vertice4 = stc_bcn_bloc(4)
+        eq4.Vertice5 = stc_bcn_bloc(5)
         eq4.Vertice3 = stc_bcn_bloc(3)
         eq4.Vertice6 = stc_bcn_bloc(6)
         eq4.CoefficienteAcquaJ1J2 = 0
@@ -2774,17 +2744,10 @@ Public Module Module1_grc
         Dim eq5 As New EquilCuneo
         ' Case 5: water ratios taken from the user percentages, for example 100 gives 1 and 50
         ' gives 0.5; a cleared switch gives 0.
-        If invertito Then
-            eq5.Vertice1 = stc_bcn_bloc(5)
-            eq5.Vertice2 = stc_bcn_bloc(4)
-            eq5.Vertice4 = stc_bcn_bloc(2)
-            eq5.Vertice5 = stc_bcn_bloc(1)
-        Else
-            eq5.Vertice1 = stc_bcn_bloc(1)
-            eq5.Vertice2 = stc_bcn_bloc(2)
-            eq5.Vertice4 = stc_bcn_bloc(4)
-            eq5.Vertice5 = stc_bcn_bloc(5)
-        End If
+        eq5.Vertice1 = stc_bcn_bloc(1)
+        eq5.Vertice2 = stc_bcn_bloc(2)
+        eq5.Vertice4 = stc_bcn_bloc(4)
+        eq5.Vertice5 = stc_bcn_bloc(5)
         eq5.Vertice3 = stc_bcn_bloc(3)
         eq5.Vertice6 = stc_bcn_bloc(6)
         If stc_fs_compl_5_ok_AP Then

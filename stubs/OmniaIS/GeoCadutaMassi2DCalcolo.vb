@@ -1141,7 +1141,6 @@ Namespace OmniaIS
             Private Sub ImpattoBarriera(b As Integer, p As G2dPunto, v As G2dVettore, omega As Double, t As Double)
                 Dim ev As DatiEvento = NuovoEvento(TipoEvento.Barriera, b, p, t, v)
                 Dim pt As ParametriTerreno = Parametri(m_md.Barriera(b).Tipologia.TipoTerreno, True)
-                ImpostaParametri(ev, pt, -1)
                 Dim d As G2dVettore = m_geo.BarDir(b)
                 Dim nb As New G2dVettore(-d.v, d.u)
                 If v.u * nb.u + v.v * nb.v > 0.0 Then nb = New G2dVettore(-nb.u, -nb.v)
@@ -1154,9 +1153,9 @@ Namespace OmniaIS
                     Arresta(ev, TipoArresto.Barriera)
                 Else
                     IniziaMoto(ev, p, v1, pt.Rt * omega)
-                    ' the event keeps the barrier's own soil, not the ground's that IniziaMoto set
-                    ImpostaParametri(ev, pt, -1)
                 End If
+                ' set last: the event keeps the barrier's own soil, not the ground's that IniziaMoto sets
+                ImpostaParametri(ev, pt, -1)
             End Sub
 
 #End Region

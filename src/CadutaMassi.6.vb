@@ -363,7 +363,7 @@ Partial Public Class CadutaMassi
             AggiornaControlliGrigliaVersante()
             CtrGri_vers.GriAttivaRiga(cm_vrs_VertNum - 1)
         Else
-            ' The count is raised before the shift, so the loop starts from the new upper index.
+            ' The count is raised before the shift, so the loop starts from the old last point.
             cm_vrs_VertNum += 1
             'aggiunge punto tra il punto selezionato
             '  e il successivo
@@ -372,7 +372,7 @@ Partial Public Class CadutaMassi
             Dim v2 As G2dPunto = G2d.PuntoMedio(dp, up, 0.5)
 
             ''sposta in avanti tutti i punti dal successivo al nuovo incluso
-            For i As Integer = cm_vrs_VertNum - 1 To rs + 1 Step -1
+            For i As Integer = cm_vrs_VertNum - 2 To rs + 1 Step -1
                 cm_vrs_VertX(i + 1) = cm_vrs_VertX(i)
                 cm_vrs_VertZ(i + 1) = cm_vrs_VertZ(i)
                 cm_vrs_PunTer(i + 1) = cm_vrs_PunTer(i)

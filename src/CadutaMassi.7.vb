@@ -69,8 +69,8 @@ Partial Public Class CadutaMassi
 
         ' At least one terrain type always remains.
         If cm_ter_Num <= 1 Then Return
-        iis = cm_ter_Num
-        ' With no selected row, iis equals the count, so the shift loop does nothing and the last
+        iis = cm_ter_Num - 1
+        ' With no selected row, iis is the last type, so the shift loop does nothing and the last
         ' type is dropped.
         If CtrGri_TipTer.GriSelRig >= 0 Then iis = CtrGri_TipTer.GriSelRig
 
@@ -194,8 +194,8 @@ Partial Public Class CadutaMassi
 
         ' At least one forcing type always remains.
         If cm_for_nro <= 1 Then Return
-        iis = cm_for_nro
-        ' With no selected row, iis equals the count, so the shift loop does nothing and the last
+        iis = cm_for_nro - 1
+        ' With no selected row, iis is the last type, so the shift loop does nothing and the last
         ' type is dropped.
         If CtrGri_TipFor.GriSelRig >= 0 Then iis = CtrGri_TipFor.GriSelRig
 

@@ -552,7 +552,7 @@ Partial Public Class CadutaMassi
     Private Sub SalvaDisegnoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalvaDisegnoToolStripMenuItem.Click
         SaveFileDialog1.Filter = "File GeoRocce (*.jpg )|*.jpg|Tutti i file (*.*)|*.*"
         SaveFileDialog1.FilterIndex = 1
-        SaveFileDialog1.DefaultExt = "grc"
+        SaveFileDialog1.DefaultExt = "jpg"
         If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' The image is disposed right after saving, so its GDI+ bitmap is released without
             ' waiting for garbage collection.

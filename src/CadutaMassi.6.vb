@@ -358,6 +358,9 @@ Partial Public Class CadutaMassi
             ' New coordinates are stored rounded to one decimal.
             cm_vrs_VertX(cm_vrs_VertNum - 1) = Math.Round(v2.x, 1)
             cm_vrs_VertZ(cm_vrs_VertNum - 1) = Math.Round(v2.y, 1)
+            ' The new last point carries the last segment's terrain and forest on to the next one.
+            cm_vrs_PunTer(cm_vrs_VertNum - 1) = cm_vrs_PunTer(cm_vrs_VertNum - 2)
+            cm_vrs_PunFor(cm_vrs_VertNum - 1) = cm_vrs_PunFor(cm_vrs_VertNum - 2)
 
             'aggiorna griglia
             AggiornaControlliGrigliaVersante()

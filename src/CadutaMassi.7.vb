@@ -515,6 +515,11 @@ Partial Public Class CadutaMassi
         cm_zd_di_pv(cm_zd_nro) = 0.0025
         cm_zd_di_d(cm_zd_nro) = 10
         cm_zd_di_num(cm_zd_nro) = 10
+        cm_zd_di_d_Sdev(cm_zd_nro) = 0
+        cm_zd_di_velH(cm_zd_nro) = 0
+        cm_zd_di_velH_Sdev(cm_zd_nro) = 0
+        cm_zd_di_velV(cm_zd_nro) = 0
+        cm_zd_di_velV_Sdev(cm_zd_nro) = 0
         cm_zd_nro += 1
         ' The guard is raised so that reselecting the new last zone (index cm_zd_nro - 1) does not
         ' run the list handler again.

@@ -3660,7 +3660,7 @@ Public Module Module1_grc
     End Enum
 
     Friend Function ConvertiCT(ByVal ct As Sisma_CatTopo) As NorNTC17gen18.CategoriaTopografica
-        Select Case SSM1_CatTopo
+        Select Case ct
             Case Sisma_CatTopo.categoria_T1
                 Return NorNTC17gen18.CategoriaTopografica.T1
             Case Sisma_CatTopo.categoria_T2
@@ -3675,7 +3675,7 @@ Public Module Module1_grc
     End Function
 
     Friend Function ConvertiCS(ByVal cs As Sisma_CatSott) As NorNTC17gen18.CategoriaSottosuolo
-        Select Case SSM1_CatSott
+        Select Case cs
             Case Sisma_CatSott.cat_sottosuolo_A
                 Return NorNTC17gen18.CategoriaSottosuolo.A
             Case Sisma_CatSott.cat_sottosuolo_B

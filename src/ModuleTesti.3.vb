@@ -253,9 +253,9 @@ Partial Module ModuleTesti
             Next
 
             p = New RelEParagrafo(rl)
-            ' Figure 4 is named in the caption only when the first Markland friction angle is
-            ' positive, the same friction check RelazioneMarkland makes before drawing any test.
-            If g_attrito_markI(0) > 0 Then
+            ' Figure 4 is named in the caption only when the Markland tests are appended below and
+            ' RelazioneMarkland draws them: a slope front and a positive first friction angle.
+            If rel_4 And fronte_ok And g_attrito_markI(0) > 0 Then
                 p.Inserisci("Stereogramma ottenuto con giaciture e poli (Fig.1-2), percentuale di densità ricavata(Fig.3) e Test di Markland(Fig.4): ")
 
             Else

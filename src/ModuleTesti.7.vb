@@ -151,6 +151,7 @@ Partial Module ModuleTesti
         DisegnaTraiettorie(cd, tiptr)
         im = Cad.ImmagineBitmap(cd, npixmax)
         im.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+        im.Dispose()
     End Sub
 
     Public Sub SalvaDisegnoGrafici(nf As String, ene As Boolean, vel As Boolean, hpr As Boolean, ntr As Boolean, npixmax As Integer, lc As String)
@@ -162,6 +163,7 @@ Partial Module ModuleTesti
         DisegnaGrafici(cd, ene, vel, hpr, ntr, lc)
         im = Cad.ImmagineBitmap(cd, npixmax)
         im.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+        im.Dispose()
     End Sub
 
     Public Sub SalvaDisegnoStabilita2D(nf As String, npixmax As Integer)
@@ -174,6 +176,7 @@ Partial Module ModuleTesti
 
         im = Cad.ImmagineBitmap(cd, npixmax)
         im.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+        im.Dispose()
     End Sub
 
     Public Function SalvaDisegnoTraiettoria(itra As Integer, nf As String, npixmax As Integer, _
@@ -525,10 +528,13 @@ Friend Class PrxBarriere
                                      m_p.Vertice(0).x, m_p.Vertice(0).y)
             ElseIf m_dn Then
                 ades = anom
+            ElseIf m_dv Then
+                ades = String.Format("(xt={0};zt={1}){2}(xb={3};zb={4})", m_p.Vertice(1).x, m_p.Vertice(1).y, vbCrLf, _
+                                     m_p.Vertice(0).x, m_p.Vertice(0).y)
             End If
             ' The label sits above vertex 1, raised by half the scaled text height, centred
             ' horizontally and bottom-aligned.
-            Cad.DisegnaTesto(dis, m_p.vertice(1).traslato(0, 0.5 * m_ct * dt), ades, 0, New G2d.Allineamento(G2d.AllinOriz.Centro, G2d.AllinVert.Basso), _
+            Cad.DisegnaTesto(dis, m_p.vertice(1).traslato(0, 0.5 * dt), ades, 0, New G2d.Allineamento(G2d.AllinOriz.Centro, G2d.AllinVert.Basso), _
                     tr_rf, tr_fd, Color.Blue, st_te, opzd)
         End If
     End Sub

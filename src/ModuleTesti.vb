@@ -541,7 +541,7 @@ Partial Module ModuleTesti
             Case Module1_grc.QSceltaJw.AcquaNotevoleEDilav
                 Return ("venute d'acqua notevoli o pressione elevata, dilavamento del materiale di riempimento, corrispondente al parametro 0.33")
             Case Module1_grc.QSceltaJw.AcEccezzInPiu
-                Return ("venute d'acqua eccezzionali o pressione d'acqua che decresce col tempo, corrispondente al parametro 1.5")
+                Return ("venute d'acqua eccezzionali o pressione d'acqua che decresce col tempo, corrispondente al parametro 0.15")
             Case Module1_grc.QSceltaJw.AcEccInMeno
                 Return ("venute d'acqua eccezzionali o pressione d'acqua che non tende a decrescere nel tempo, corrispondente al parametro 0.55")
             Case Else
@@ -603,10 +603,14 @@ Partial Module ModuleTesti
         ' × 25.4 = 254 mm. The value follows the DPI reported by this Graphics, so the same lar
         ' can yield a different width on another system.
         DisegnaIntestazione(g, 25.4F * lar / g.DpiX)
+        g.Dispose()
         ' The file at nf is written in JPEG format whatever its extension, and an existing file at
         ' that path is replaced. An invalid or unwritable path makes Save throw.
-        bm.Save(nf, Imaging.ImageFormat.Jpeg)
-        bm.Dispose()
+        Try
+            bm.Save(nf, Imaging.ImageFormat.Jpeg)
+        Finally
+            bm.Dispose()
+        End Try
 
     End Sub
 

@@ -139,6 +139,15 @@ Public Class RelazioniTest
     End Sub
 
     <Fact>
+    Public Sub RelazioneQConIlJwDelCalcolo()
+        rel_2 = True : q_compilato = True
+        q_jw_scelto = QSceltaJw.AcEccezzInPiu
+        Dim html As String = Salva(AddressOf CreaRelazioneTotale)
+        Assert.Contains("<h2>Relazione sulla classificazione mediante l'indice Q, Barton (1979)</h2>", html)
+        Assert.Contains("che decresce col tempo, corrispondente al parametro " & QCalcolaJw().ToString(Globalization.CultureInfo.InvariantCulture), html)
+    End Sub
+
+    <Fact>
     Public Sub RelazioneGiacitureConTabellaEStereogrammi()
         g_numgia = 3
         g_nome(0) = "S1" : g_dip(0) = 45 : g_dipdir(0) = 120

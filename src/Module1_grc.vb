@@ -120,7 +120,7 @@ Public Module Module1_grc
     Public q_jr_scelto As QSceltaJr
     Public q_jw_scelto As QSceltaJw
     Public q_srf_scelto As QSceltaSRF
-    Public q_calcolato As Integer         'valore Q calcolato
+    Public q_calcolato As Double          'valore Q calcolato
     Public q_compilato As Boolean         'false se non completo o non valido
 
 #End Region
@@ -1693,7 +1693,7 @@ Public Module Module1_grc
             Case QSceltaJw.AcEccezzInPiu
                 Return 0.15
             Case QSceltaJw.AcEccInMeno
-                Return 0.55
+                Return 0.075
         End Select
     End Function
 
@@ -1724,10 +1724,9 @@ Public Module Module1_grc
     End Enum
 
     ''' <summary>
-    ''' The argument is an Integer. With DIM014 = 10 and DIM011 = 100, the upper bounds run 0.01,
-    ''' 0.1, 1, 4, 10, 40, 100, 400.
+    ''' With DIM014 = 10 and DIM011 = 100, the upper bounds run 0.01, 0.1, 1, 4, 10, 40, 100, 400.
     ''' </summary>
-    Public Function QClasse(ByVal q As Integer) As ClasseRilevataQ
+    Public Function QClasse(ByVal q As Double) As ClasseRilevataQ
         If q <= 0.01 Then
             Return ClasseRilevataQ.EccezzionalmenteScadente
         ElseIf q <= 0.1 Then
@@ -1801,10 +1800,9 @@ Public Module Module1_grc
     End Function
 
     ''' <summary>
-    ''' Q = RQD/Jn · Jr/Ja · Jw/SRF, floored to an integer. Example: RQD 80, Jn 4, Jr 2, Ja 1, Jw 1,
-    ''' SRF 1 gives 40.
+    ''' Q = RQD/Jn · Jr/Ja · Jw/SRF. Example: RQD 80, Jn 4, Jr 2, Ja 1, Jw 1, SRF 1 gives 40.
     ''' </summary>
-    Public Function QCalcola() As Integer
+    Public Function QCalcola() As Double
         '
         Dim ia As Double = QCalcolaJa()
         Dim ijn As Double = QCalcolaJn()
@@ -1812,8 +1810,8 @@ Public Module Module1_grc
         Dim iw As Double = QCalcolaJw()
         Dim isrf As Double = QCalcolaSRF()
         ' A factor left at NonScelto returns 0. A zero Jn, Ja or SRF makes the quotient infinite
-        ' or NaN, and CInt then throws an OverflowException.
-        Return CInt(Math.Floor(q_rqd / ijn * (ir / ia) * (iw / isrf)))
+        ' or NaN.
+        Return q_rqd / ijn * (ir / ia) * (iw / isrf)
     End Function
 
     Public Function GSICalcolaP1() As Integer
@@ -2065,7 +2063,7 @@ Public Module Module1_grc
                 F3 = -5
                 roma_F3_txt = "Favorevole (inclinazione giunti 10° ~ 0°)"
             ElseIf incgeb = 0 Then
-                F3 = -7
+                F3 = -25
                 roma_F3_txt = "Discreto (inclinazione giunti  0°)"
             ElseIf incgeb < 0 And incgeb >= -10 Then
                 F3 = -50
@@ -2832,14 +2830,14 @@ Public Module Module1_grc
     End Sub
 
     ''' <summary>
-    ''' Bolt force as a G3dVettore: u is the east component sin(dipdir), v the north component
-    ''' cos(dipdir), w = −sin(dip), pointing down for a positive dip. The magnitude is the bolt
-    ''' intensity. Example: dipdir 90°, dip 0° gives (1, 0, 0).
+    ''' Bolt force as a G3dVettore: u is the east component cos(dip)·sin(dipdir), v the north
+    ''' component cos(dip)·cos(dipdir), w = −sin(dip), pointing down for a positive dip. The
+    ''' magnitude is the bolt intensity. Example: dipdir 90°, dip 0° gives (1, 0, 0).
     ''' </summary>
     Public Function ForzaTirante(ByVal ind As Integer) As G3dVettore
         Dim res As New G3dVettore
-        res.u = Math.Cos(Math.PI / 2 - stc_tir_dipdir(ind) * Math.PI / 180)
-        res.v = Math.Sin(Math.PI / 2 - stc_tir_dipdir(ind) * Math.PI / 180)
+        res.u = Math.Cos(stc_tir_dip(ind) * Math.PI / 180) * Math.Cos(Math.PI / 2 - stc_tir_dipdir(ind) * Math.PI / 180)
+        res.v = Math.Cos(stc_tir_dip(ind) * Math.PI / 180) * Math.Sin(Math.PI / 2 - stc_tir_dipdir(ind) * Math.PI / 180)
         res.w = Math.Sin(-stc_tir_dip(ind) * Math.PI / 180)
         res.Modulo = stc_tir_int(ind)
         Return res
@@ -2847,8 +2845,8 @@ Public Module Module1_grc
 
     Public Function ForzaForze(ByVal ind As Integer) As G3dVettore
         Dim res As New G3dVettore
-        res.u = Math.Cos(Math.PI / 2 - stc_foe_dipdir(ind) * Math.PI / 180)
-        res.v = Math.Sin(Math.PI / 2 - stc_foe_dipdir(ind) * Math.PI / 180)
+        res.u = Math.Cos(stc_foe_dip(ind) * Math.PI / 180) * Math.Cos(Math.PI / 2 - stc_foe_dipdir(ind) * Math.PI / 180)
+        res.v = Math.Cos(stc_foe_dip(ind) * Math.PI / 180) * Math.Sin(Math.PI / 2 - stc_foe_dipdir(ind) * Math.PI / 180)
         res.w = Math.Sin(-stc_foe_dip(ind) * Math.PI / 180)
         res.Modulo = stc_foe_int(ind)
         Return res

@@ -676,7 +676,7 @@ Module ModuleSalvaApri
             ElseIf inf_d.Nome = "q_srf_scelto" Then
                 q_srf_scelto = inf_d.ValoreInteger
             ElseIf inf_d.Nome = "q_calcolato" Then
-                q_calcolato = inf_d.ValoreInteger
+                q_calcolato = inf_d.ValoreDouble
             ElseIf inf_d.Nome = "q_compilato" Then
                 q_compilato = inf_d.ValoreBoolean
 

@@ -543,7 +543,7 @@ Partial Module ModuleTesti
             Case Module1_grc.QSceltaJw.AcEccezzInPiu
                 Return ("venute d'acqua eccezzionali o pressione d'acqua che decresce col tempo, corrispondente al parametro 0.15")
             Case Module1_grc.QSceltaJw.AcEccInMeno
-                Return ("venute d'acqua eccezzionali o pressione d'acqua che non tende a decrescere nel tempo, corrispondente al parametro 0.55")
+                Return ("venute d'acqua eccezzionali o pressione d'acqua che non tende a decrescere nel tempo, corrispondente al parametro 0.075")
             Case Else
                 Return ("INDETERMINATO")
         End Select

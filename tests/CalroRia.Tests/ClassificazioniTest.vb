@@ -54,10 +54,16 @@ Public Class ClassificazioniTest
     <Fact>
     Public Sub QDiBartonEClasse()
         DatiQ(QSceltaJw.SenzaA)
-        Dim q As Integer = QCalcola()
+        Dim q As Double = QCalcola()
         ' 90 / 4 · 3 / 1 · 1 / 2.5 = 27
-        Assert.Equal(27, q)
+        Assert.Equal(27, q, 6)
         Assert.Equal(ClasseRilevataQ.Buona, QClasse(q))
+        ' Below 1 it keeps its decimals: 2 / 4 · 3 / 1 · 1 / 2.5 = 0.6, very poor, and RSR follows it.
+        q_rqd = 2
+        q_calcolato = QCalcola()
+        Assert.Equal(0.6, q_calcolato, 6)
+        Assert.Equal(ClasseRilevataQ.MoltoScadente, QClasse(q_calcolato))
+        Assert.Equal(CInt(13.3 * Math.Log10(0.6) + 46), RSRCalcola(False, True))
     End Sub
 
     <Fact>
@@ -115,8 +121,9 @@ Public Class ClassificazioniTest
         Assert.Equal(-5, f3)
         CalcolaF(False, False, True, 0, 0, 60.0, 45.0, f1, f2, f3)
         Assert.Equal(0, f3)
+        ' Equal inclinations are fair: −25, as the RMR adjustment for slopes.
         CalcolaF(False, False, True, 0, 0, 45.0, 45.0, f1, f2, f3)
-        Assert.Equal(-7, f3)
+        Assert.Equal(-25, f3)
         CalcolaF(False, False, True, 0, 0, 40.0, 45.0, f1, f2, f3)
         Assert.Equal(-50, f3)
     End Sub
@@ -133,9 +140,12 @@ Public Class ClassificazioniTest
         CalcolaF(True, False, True, 355.0, 5.0, 35.0, 45.0, f1, f2, f3)
         Assert.Equal(0.68, f1, 6)
         Assert.Equal(-50, f3)
-        ' Q: exceptional inflow lowers Q below the dry value (27 · 0.15 = 4.05).
+        ' Q: exceptional inflow lowers Q below the dry value (27 · 0.15 = 4.05), and more when it does not decay
+        ' (27 · 0.075 = 2.025).
         DatiQ(QSceltaJw.AcEccezzInPiu)
-        Assert.Equal(4, QCalcola())
+        Assert.Equal(4.05, QCalcola(), 6)
+        DatiQ(QSceltaJw.AcEccInMeno)
+        Assert.Equal(2.025, QCalcola(), 6)
     End Sub
 
 End Class

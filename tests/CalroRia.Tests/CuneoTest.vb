@@ -32,6 +32,12 @@ Public Class CuneoTest
         Assert.Equal("J1J2", stc_fs_compl_3_ok_tipo)
         ' Water on the joints lowers it.
         Assert.True(stc_fs_compl_1 < stc_fs_compl_3)
+        ' A vertical load acts as more weight: the dry cohesionless wedge keeps its factor.
+        stc_foe_num = 1 : stc_foe_dip(0) = 90 : stc_foe_dipdir(0) = 0 : stc_foe_int(0) = 100000
+        FsCuneoCompleto(1500, 0)
+        Assert.Equal(stc_fs_compl_3, stc_fs_compl_4, 3)
+        ' No reset clears the wedge's forces.
+        stc_foe_num = 0
     End Sub
 
     <Fact>

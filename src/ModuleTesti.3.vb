@@ -204,8 +204,11 @@ Partial Module ModuleTesti
 
             p = New RelEParagrafo(rl)
             p.Inserisci("")
-            p = New RelEParagrafo(rl)
-            p.Inserisci(String.Format(" - Fronte: dip (inclinazione) = {0} ; dipdir (immersione) = {1}", g_dip_fronte, g_dipdir_fronte))
+            ' The slope front is stated only when one was entered.
+            If fronte_ok Then
+                p = New RelEParagrafo(rl)
+                p.Inserisci(String.Format(" - Fronte: dip (inclinazione) = {0} ; dipdir (immersione) = {1}", g_dip_fronte, g_dipdir_fronte))
+            End If
 
             p = New RelEParagrafo(rl)
             p.Inserisci("")

@@ -33,7 +33,7 @@ Partial Module ModuleTesti
         para = New RelEParagrafo(rl)
         para.Inserisci("- altezza giunto di trazione = " & st2d_Z.ToString & " cm")
         para = New RelEParagrafo(rl)
-        para.Inserisci("- profondità del giunto di trazione = " & st2d_Zw.ToString & " cm")
+        para.Inserisci("- altezza dell'acqua nel giunto di trazione = " & st2d_Zw.ToString & " cm")
         para = New RelEParagrafo(rl)
         para.Inserisci("- angolo di attrito = " & st2d_phi.ToString & "°")
         para = New RelEParagrafo(rl)

@@ -77,7 +77,7 @@ Partial Module ModuleTesti
                 Return ("tra 0.6 e 2 m, corrispondente al parametro 15")
 
             Case Module1_grc.RMRSceltaP3.Tra0p2E0p6
-                Return ("tra 0.2 e 0.6 m, corrispondente al parametro 12")
+                Return ("tra 0.2 e 0.6 m, corrispondente al parametro 10")
 
             Case Module1_grc.RMRSceltaP3.Tra60E200
                 Return ("tra 60 e 200 mm, corrispondente al parametro 8")
@@ -345,7 +345,7 @@ Partial Module ModuleTesti
                 Return ("tra 0.6 e 2 m, corrispondente al parametro 15")
 
             Case Module1_grc.GSISceltaP3.Tra0p2E0p6
-                Return ("tra 0.2 e 0.6 m, corrispondente al parametro 12")
+                Return ("tra 0.2 e 0.6 m, corrispondente al parametro 10")
 
             Case Module1_grc.GSISceltaP3.Tra60E200
                 Return ("tra 60 e 200 mm, corrispondente al parametro 8")

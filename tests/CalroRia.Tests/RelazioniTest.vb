@@ -139,12 +139,16 @@ Public Class RelazioniTest
     End Sub
 
     <Fact>
-    Public Sub RelazioneQConIlJwDelCalcolo()
-        rel_2 = True : q_compilato = True
+    Public Sub RelazioneClassificazioniConIParametriDelCalcolo()
+        rel_2 = True : q_compilato = True : rmr_compilato = True : gsi_compilato = True
         q_jw_scelto = QSceltaJw.AcEccezzInPiu
+        rmr_p3_scelto = RMRSceltaP3.Tra0p2E0p6 : gsi_p3_scelto = GSISceltaP3.Tra0p2E0p6
         Dim html As String = Salva(AddressOf CreaRelazioneTotale)
         Assert.Contains("<h2>Relazione sulla classificazione mediante l'indice Q, Barton (1979)</h2>", html)
         Assert.Contains("che decresce col tempo, corrispondente al parametro " & QCalcolaJw().ToString(Globalization.CultureInfo.InvariantCulture), html)
+        ' The spacing sentence of RMR and of GSI states the rating they score.
+        Assert.Equal(2, Regex.Matches(html, "tra 0.2 e 0.6 m, corrispondente al parametro " & RMRCalcolaP3() & "<").Count)
+        Assert.Equal(RMRCalcolaP3(), GSICalcolaP3())
     End Sub
 
     <Fact>
@@ -169,6 +173,9 @@ Public Class RelazioniTest
         Assert.True(Pixel(img(1).Item2, Color.Red) > 20)
         ' Without rel_4 no Markland test follows.
         Assert.DoesNotContain("Markland n°", html)
+        ' Without a front none is stated.
+        fronte_ok = False : giac_densElab = False
+        Assert.DoesNotContain("Fronte:", Salva(AddressOf CreaRelazioneGiaciture))
     End Sub
 
     <Fact>
@@ -244,6 +251,7 @@ Public Class RelazioniTest
 
         Assert.Contains("<h2>Relazione sulla stabilità per scivolamento piano</h2>", html)
         Assert.Contains("- inclinazione del piano di scivolamento = 45°", html)
+        Assert.Contains("- altezza dell'acqua nel giunto di trazione = " & st2d_Zw.ToString & " cm", html)
         Assert.Contains("- fs = " & Math.Round(st2d_fs, 2).ToString & " &lt; 1.3 (Non Verificato)", html)
         Assert.Contains("- fs (kv giù) = " & Math.Round(st2d_fs_ssm_kvGiu, 2).ToString & " &lt; 1.3", html)
         ' The section, declared JPG.

@@ -604,6 +604,7 @@ Fine:
             RidisegnaTutto()
             m_DisattivaEvento = False
         End If
+        fc.Dispose()
 
 
     End Sub
@@ -626,6 +627,7 @@ Fine:
             RidisegnaTutto()
             m_DisattivaEvento = False
         End If
+        fc.Dispose()
 
     End Sub
 

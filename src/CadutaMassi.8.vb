@@ -427,6 +427,7 @@ Partial Public Class CadutaMassi
             cad_cm.CadColoreSfondo = frmx.ColColore
             lb_col_sfondo.BackColor = frmx.ColColore
         End If
+        frmx.Dispose()
     End Sub
     Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click
         'col bar
@@ -437,6 +438,7 @@ Partial Public Class CadutaMassi
             cm_col_bar = frmx.ColColore
             lb_col_bar.BackColor = frmx.ColColore
         End If
+        frmx.Dispose()
         ' The drawing is refreshed even when the dialog was cancelled.
         RidisegnaTutto()
     End Sub
@@ -449,6 +451,7 @@ Partial Public Class CadutaMassi
             cm_col_barsup = frmx.ColColore
             lb_col_barsup.BackColor = frmx.ColColore
         End If
+        frmx.Dispose()
         RidisegnaTutto()
     End Sub
     Private Sub Button11_Click(sender As Object, e As EventArgs) Handles Button11.Click
@@ -460,6 +463,7 @@ Partial Public Class CadutaMassi
             cm_col_traMax = frmx.ColColore
             lb_col_traMax.BackColor = frmx.ColColore
         End If
+        frmx.Dispose()
         RidisegnaTutto()
     End Sub
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
@@ -471,6 +475,7 @@ Partial Public Class CadutaMassi
             cm_col_traMin = frmx.ColColore
             lb_col_traMin.BackColor = frmx.ColColore
         End If
+        frmx.Dispose()
         RidisegnaTutto()
     End Sub
     Private Sub Button21_Click(sender As Object, e As EventArgs) Handles Button21.Click
@@ -482,6 +487,7 @@ Partial Public Class CadutaMassi
             cm_col_grafMax = frmx.ColColore
             lb_col_enerMax.BackColor = frmx.ColColore
         End If
+        frmx.Dispose()
         RidisegnaTutto()
     End Sub
     Private Sub Button19_Click(sender As Object, e As EventArgs) Handles Button19.Click
@@ -493,6 +499,7 @@ Partial Public Class CadutaMassi
             cm_col_grafMin = frmx.ColColore
             lb_col_enerMin.BackColor = frmx.ColColore
         End If
+        frmx.Dispose()
         RidisegnaTutto()
     End Sub
     Private Sub Button20_Click(sender As Object, e As EventArgs) Handles Button20.Click
@@ -504,6 +511,7 @@ Partial Public Class CadutaMassi
             cm_col_grafMedia = frmx.ColColore
             lb_col_enerMed.BackColor = frmx.ColColore
         End If
+        frmx.Dispose()
         RidisegnaTutto()
     End Sub
     Private Sub cb_carter_CheckedChanged_1(sender As Object, e As EventArgs) Handles cb_carter.CheckedChanged

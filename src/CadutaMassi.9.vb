@@ -412,6 +412,7 @@ Partial Public Class CadutaMassi
             cad_cm.CadColoreSfondo = c.ColColore
             lb_col_sfondo.BackColor = c.ColColore
         End If
+        c.Dispose()
     End Sub
 
     Private Sub lb_col_bar_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lb_col_bar.MouseClick
@@ -421,6 +422,7 @@ Partial Public Class CadutaMassi
             cm_col_bar = c.ColColore
             lb_col_bar.BackColor = c.ColColore
         End If
+        c.Dispose()
         ' The drawing is refreshed even when the colour dialog is cancelled.
         RidisegnaTutto()
     End Sub
@@ -432,6 +434,7 @@ Partial Public Class CadutaMassi
             cm_col_barsup = c.ColColore
             lb_col_barsup.BackColor = c.ColColore
         End If
+        c.Dispose()
         RidisegnaTutto()
     End Sub
 
@@ -442,6 +445,7 @@ Partial Public Class CadutaMassi
             cm_col_traMax = c.ColColore
             lb_col_traMax.BackColor = c.ColColore
         End If
+        c.Dispose()
         RidisegnaTutto()
     End Sub
 
@@ -452,6 +456,7 @@ Partial Public Class CadutaMassi
             cm_col_traMin = c.ColColore
             lb_col_traMin.BackColor = c.ColColore
         End If
+        c.Dispose()
         RidisegnaTutto()
     End Sub
 
@@ -462,6 +467,7 @@ Partial Public Class CadutaMassi
             cm_col_grafMax = c.ColColore
             lb_col_enerMax.BackColor = c.ColColore
         End If
+        c.Dispose()
         RidisegnaTutto()
     End Sub
 
@@ -472,6 +478,7 @@ Partial Public Class CadutaMassi
             cm_col_grafMin = c.ColColore
             lb_col_enerMin.BackColor = c.ColColore
         End If
+        c.Dispose()
         RidisegnaTutto()
     End Sub
 
@@ -482,6 +489,7 @@ Partial Public Class CadutaMassi
             cm_col_grafMedia = c.ColColore
             lb_col_enerMed.BackColor = c.ColColore
         End If
+        c.Dispose()
         RidisegnaTutto()
     End Sub
 
@@ -554,11 +562,14 @@ Partial Public Class CadutaMassi
         SaveFileDialog1.FilterIndex = 1
         SaveFileDialog1.DefaultExt = "jpg"
         If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            ' The image is disposed right after saving, so its GDI+ bitmap is released without
-            ' waiting for garbage collection.
+            ' The image is disposed after saving, even when the save fails, so its GDI+ bitmap is
+            ' released without waiting for garbage collection.
             Dim im As Drawing.Bitmap = cad_cm.CadImmagineBitmap(1000)
-            im.Save(SaveFileDialog1.FileName, Imaging.ImageFormat.Jpeg)
-            im.Dispose()
+            Try
+                im.Save(SaveFileDialog1.FileName, Imaging.ImageFormat.Jpeg)
+            Finally
+                im.Dispose()
+            End Try
         End If
     End Sub
 

@@ -529,6 +529,10 @@ Module ModuleCadutaMAssi
         End If
         dis.AggiungiCerchio(pm, raj, "", Color.Black, 1, 0)
       Next
+      ' Load has copied the clip into the player, so its resource stream and the player are released
+      ' here; a clip already playing goes on.
+      rs.Stream.Dispose()
+      rs.Dispose()
     End If
   End Sub
 

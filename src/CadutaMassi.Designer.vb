@@ -927,8 +927,8 @@ Partial Class CadutaMassi
         '
         Me.c_M_Vv_sdv.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.c_M_Vv_sdv.ForeColor = System.Drawing.Color.Black
-        InitializeComponentPart2()
-        InitializeComponentPart3()
-        InitializeComponentPart4()
+        InitializeComponentDati()
+        InitializeComponentAnalisi()
+        InitializeComponentOpzioni()
     End Sub
 End Class

@@ -36,6 +36,12 @@ Partial Friend Class PrxMasso
         '
         LeggiVertici()
     End Sub
+    ' dalla struttura dati del calcolo
+    Private Sub LeggiVertici()
+        ' The two cached points come from the calculation data, as ScriviVertici writes them back.
+        m_p0 = New G2dPunto(cm_zd_X0(m_izd), cm_zd_Z0(m_izd))
+        m_p1 = New G2dPunto(cm_zd_X1(m_izd), cm_zd_Z1(m_izd))
+    End Sub
     ' nella struttura dati del calcolo
     Private Sub ScriviVertici()
         ' Only the two cached points go back into the calculation data; the type and the

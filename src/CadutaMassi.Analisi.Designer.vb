@@ -5,7 +5,7 @@ Partial Class CadutaMassi
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
-    Private Sub InitializeComponentPart3()
+    Private Sub InitializeComponentAnalisi()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(CadutaMassi))
         Me.GroupBox6.Controls.Add(Me.c_modri_cr)
         Me.GroupBox6.Controls.Add(Me.c_modri_ck)

@@ -5,7 +5,7 @@ Partial Class CadutaMassi
     'Può essere modificata in Progettazione Windows Form.  
     'Non modificarla nell'editor del codice.
     <System.Diagnostics.DebuggerStepThrough()> _
-    Private Sub InitializeComponentPart2()
+    Private Sub InitializeComponentDati()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(CadutaMassi))
         '
         'c_M_Vv_sdv

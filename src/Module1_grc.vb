@@ -3939,7 +3939,7 @@ Public Module Module1_grc
         For I As Integer = 0 To cm_bar_num - 1
             cm_bar_X0(I) = datiGeoMassi.Barriere.Barriera(I).X0
             ' Z0 is computed from X0, so X0 for this index must be stored first.
-            cm_bar_Z0(I) = ModuleCadutaMAssi.ZBarrieraDaX(I, cm_bar_X0(I), cm_bar_X0(I))
+            cm_bar_Z0(I) = ModuleCadutaMassi.ZBarrieraDaX(I, cm_bar_X0(I), cm_bar_X0(I))
             cm_bar_X1(I) = datiGeoMassi.Barriere.Barriera(I).X1
             cm_bar_Z1(I) = datiGeoMassi.Barriere.Barriera(I).Z1
             cm_bar_desc(I) = datiGeoMassi.Barriere.Barriera(I).Descrizione

@@ -1,6 +1,6 @@
 Imports OmniaIS
 
-Module ModuleCadutaMAssi
+Module ModuleCadutaMassi
 
 #Region "Costanti"
   ' fuori program per problemi accur. (MODIFICARE QUI PER RIASSEGNARE UNA VAR. ESTERNAE CONDIVISIBILE)
@@ -80,11 +80,11 @@ Module ModuleCadutaMAssi
       dis.AggiungiPolilinea(pol, "", Color.LightGray)
     Else
       For j As Integer = 0 To cm_vrs_VertNum - 2
-        Dim pa As New G2dPunto(cm_vrs_VertX(j), cm_vrs_VertZ(j))
-        Dim p0 As New G2dPunto(cm_vrs_VertX(j + 1), cm_vrs_VertZ(j + 1))
+        Dim p0 As New G2dPunto(cm_vrs_VertX(j), cm_vrs_VertZ(j))
+        Dim p1 As New G2dPunto(cm_vrs_VertX(j + 1), cm_vrs_VertZ(j + 1))
         ' Segment j is coloured by the soil of its starting vertex j, so the last vertex's soil is
         ' never drawn.
-        dis.AggiungiSegmento(pa, p0, "", cm_ter_colr(cm_vrs_PunTer(j)))
+        dis.AggiungiSegmento(p0, p1, "", cm_ter_colr(cm_vrs_PunTer(j)))
       Next
     End If
   End Sub
@@ -149,7 +149,6 @@ Module ModuleCadutaMAssi
       'SCALA
       Dim sc As Single = System.Convert.ToSingle(Math.Max(Xmx - Xmi, Zmx - Zmi) / 100)
       sc = Math.Max(coet * sc, 0.01)
-      stq = New CadStileQuota
       stq = dis.Stili.AggiungiStileQuota(sc, "Arial", True)
       stq.DimensioniStile = Cad.DimensioniStile.Modello
 
@@ -188,7 +187,6 @@ Module ModuleCadutaMAssi
       If zy <= 0.0 Then Continue For
       Dim p0 As New G2dPunto(cm_vrs_VertX(j), cm_vrs_VertZ(j))
       Dim p1 As New G2dPunto(cm_vrs_VertX(j + 1), cm_vrs_VertZ(j + 1))
-      Dim pm As G2dPunto = G2d.PuntoMedio(p0, p1)
       Dim pol As New G2dPoligono(4)
       pol.Vertice(0) = p0
       pol.Vertice(1) = p1
@@ -225,10 +223,10 @@ Module ModuleCadutaMAssi
     dis.SvuotaLivelloAttivo()
     If (ind < 0) Then Exit Sub
     If (ind >= cm_vrs_VertNum - 1) Then Exit Sub
-    Dim pa As New G2dPunto(cm_vrs_VertX(ind), cm_vrs_VertZ(ind))
-    Dim p0 As New G2dPunto(cm_vrs_VertX(ind + 1), cm_vrs_VertZ(ind + 1))
-    Dim sty As CadStileTratto = dis.Stili.AggiungiStileTratto(1, True)
-    dis.AggiungiSegmento(pa, p0, "", cm_ter_colr(cm_vrs_PunTer(ind)))
+    Dim p0 As New G2dPunto(cm_vrs_VertX(ind), cm_vrs_VertZ(ind))
+    Dim p1 As New G2dPunto(cm_vrs_VertX(ind + 1), cm_vrs_VertZ(ind + 1))
+    dis.Stili.AggiungiStileTratto(1, True)
+    dis.AggiungiSegmento(p0, p1, "", cm_ter_colr(cm_vrs_PunTer(ind)))
   End Sub
 
 #End Region
@@ -249,7 +247,6 @@ Module ModuleCadutaMAssi
 
     'STILESTESTO
     Dim StiTes As CadStileTesto
-    StiTes = New CadStileTesto
     StiTes = dis.Stili.AggiungiStileTesto(alt, "Arial", True)
     StiTes.DimensioniStile = Cad.DimensioniStile.Modello
     StiTes.UsaSfondo = True
@@ -450,24 +447,24 @@ Module ModuleCadutaMAssi
       stt.RiempimentoSfondo.Colore = Color.GreenYellow
 
       'CERCHI E TESTI
-      Dim imor As Integer = -1
+      Dim iev As Integer = -1
       Dim rs As New System.Media.SoundPlayer()
       rs.Stream = My.Resources.rb_rocce_1
       rs.Load()
       For jtr As Integer = 0 To cm_cin_rm.DatiTraiettorie.NumeroTraiettorie - 1
-        Dim tmp0, dsp As Double
+        Dim em, er As Double
         Dim pm As G2dPunto
         Dim vv As G2dVettore
-        Dim hpr As Double
-        ' imor is passed ByRef and receives the index of the current event, or stays negative when
-        ' there is none. tmp0 and dsp are later shown as translational and rotational energy.
-        cm_cin_rm.PuntoSuTraiettoria(jtr, cm_tr_t, pm, vv, hpr, tmp0, dsp, imor)
+        Dim wm As Double
+        ' iev is passed ByRef and receives the index of the current event, or stays negative when
+        ' there is none.
+        cm_cin_rm.PuntoSuTraiettoria(jtr, cm_tr_t, pm, vv, wm, em, er, iev)
         ' The sound plays only for trajectory 0, and only when its current event index changes.
         ' cm_tr_ir keeps the last played index between calls, so stepping the time plays each
-        ' event once. imor > 0 leaves out event 0.
-        If cm_audio AndAlso jtr = 0 AndAlso imor > 0 AndAlso imor <> cm_tr_ir Then
-          cm_tr_ir = imor
-          Select Case cm_cin_rm.DatiTraiettorie(jtr)(imor).Tipo
+        ' event once. iev > 0 leaves out event 0.
+        If cm_audio AndAlso jtr = 0 AndAlso iev > 0 AndAlso iev <> cm_tr_ir Then
+          cm_tr_ir = iev
+          Select Case cm_cin_rm.DatiTraiettorie(jtr)(iev).Tipo
             Case GeoCadutaMassi2D.TipoEvento.EvR2D
               ' Stop before Play restarts the clip if it is still sounding from the previous
               ' event.
@@ -479,7 +476,7 @@ Module ModuleCadutaMAssi
               System.Media.SystemSounds.Hand.Play()
           End Select
         End If
-        Dim raj As Double = cm_cin_rm.DatiTraiettorie(jtr).Masso.Diametro
+        Dim diam As Double = cm_cin_rm.DatiTraiettorie(jtr).Masso.Diametro
         Dim mas As Double = cm_cin_rm.DatiTraiettorie(jtr).Masso.Massa
         Dim jzz As Double = cm_cin_rm.DatiTraiettorie(jtr).Masso.MomJ
         Dim tesev As String = ""
@@ -516,8 +513,8 @@ Module ModuleCadutaMAssi
             verev = False
           End If
         End If
-        If verev AndAlso (imor >= 0) Then
-          tesev = TestoEvento(jtr, imor, vv, hpr, raj, mas, jzz, tmp0, dsp)
+        If verev AndAlso (iev >= 0) Then
+          tesev = TestoEvento(jtr, iev, vv, wm, diam, mas, jzz, em, er)
         End If
         'TESTO SU TRAIETTORIA TR
         If (Not String.IsNullOrEmpty(tesev)) Then
@@ -527,7 +524,7 @@ Module ModuleCadutaMAssi
           dis.AggiungiTesto(tmppm, tesev, 0.0, G2d.Allineamento.SopraCentro, "", Color.Black, stt.Indice)
           dis.AggiungiSegmento(pm, tmppm, String.Empty, Color.Black, sty.Indice)
         End If
-        dis.AggiungiCerchio(pm, raj, "", Color.Black, 1, 0)
+        dis.AggiungiCerchio(pm, diam, "", Color.Black, 1, 0)
       Next
       ' Load has copied the clip into the player, so its resource stream and the player are released
       ' here; a clip already playing goes on.
@@ -945,24 +942,22 @@ Module ModuleCadutaMAssi
       ' Sets how many samples to take between two events: the span time divided by 0.1, rounded
       ' when converted to Integer, then limited to 10..50. For example, dtm = 2.3 gives 23, 0.5
       ' gives 10 and 8.0 gives 50.
-      Dim nev As Integer = dtm / 0.1
-      nev = Math.Max(nev, 10) : nev = Math.Min(nev, 50)
-      For et As Integer = 0 To nev - 1
-        ' et runs from 0 to nev - 1 and is divided by nev - 1, so both ends of the span are
+      Dim ncamp As Integer = dtm / 0.1
+      ncamp = Math.Max(ncamp, 10) : ncamp = Math.Min(ncamp, 50)
+      For et As Integer = 0 To ncamp - 1
+        ' et runs from 0 to ncamp - 1 and is divided by ncamp - 1, so both ends of the span are
         ' sampled. The last point of one span therefore repeats as the first point of the next.
-        Dim tmps As Double = ttm + et * dtm / (nev - 1)
-        Dim p As G2dPunto, v As G2dVettore, h As Double
+        Dim tmps As Double = ttm + et * dtm / (ncamp - 1)
+        Dim p As G2dPunto, v As G2dVettore, w As Double
         Dim em As Double, er As Double, ie As Integer
-        cm_cin_rm.PuntoSuTraiettoria(im, tmps, p, v, h, em, er, ie)
+        cm_cin_rm.PuntoSuTraiettoria(im, tmps, p, v, w, em, er, ie)
         pol.Aggiungi(p)
 
         ' Energy is stored in kJ, but the speed added below keeps the raw vector modulus with no
         ' unit change.
-        Dim vne As Double = em : vne /= 1000.0 'kJ
-        ene.Aggiungi(vne)
+        ene.Aggiungi(em / 1000.0) 'kJ
 
-        Dim vvl As Double = v.Modulo
-        vel.Aggiungi(vvl)
+        vel.Aggiungi(v.Modulo)
       Next
     Next
   End Sub
@@ -1012,9 +1007,9 @@ Module ModuleCadutaMAssi
       End If
     End If
     For j As Integer = 0 To cm_vrs_VertNum - 2
-      Dim pa As New G2dPunto(cm_vrs_VertX(j), cm_vrs_VertZ(j))
-      Dim p0 As New G2dPunto(cm_vrs_VertX(j + 1), cm_vrs_VertZ(j + 1))
-      Dim lu As Double = G2d.DistanzaPuntoPunto(pa, p0)
+      Dim p0 As New G2dPunto(cm_vrs_VertX(j), cm_vrs_VertZ(j))
+      Dim p1 As New G2dPunto(cm_vrs_VertX(j + 1), cm_vrs_VertZ(j + 1))
+      Dim lu As Double = G2d.DistanzaPuntoPunto(p0, p1)
       If (lu <= 0.000001) Then
         MessageBox.Show("Il profilo del pendio contiene segmenti con lunghezza nulla.", g_dp.TitoloProg, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Exit For
@@ -1089,7 +1084,6 @@ Module ModuleCadutaMAssi
 
     'BARRIERE
     md.SvuotaBarriere()
-    Dim itbar As Integer = md.NumeroTerreni - 1 'INDICE DALLE BARRIERE...
     For ibar As Integer = 0 To cm_bar_num - 1
       md.AggiungiBarriera()
       md.Barriera(md.NumeroBarriere - 1).Punto0 = New G2dPunto(cm_bar_X0(ibar), cm_bar_Z0(ibar))

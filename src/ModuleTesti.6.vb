@@ -1049,7 +1049,7 @@ Partial Module ModuleTesti
             Next
 
             'grafici
-            Dim numtraie = ModuleCadutaMAssi.NumeroTotMassi()
+            Dim numtraie = ModuleCadutaMassi.NumeroTotMassi()
             ' numtraie comes from NumeroTotMassi, not from the result's NumeroTraiettorie. With a
             ' single path the maximum and minimum would be the same curve, so the graphs need at
             ' least two.

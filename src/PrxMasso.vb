@@ -298,7 +298,7 @@ Partial Friend Class PrxMasso
         '
         If m_dv Then
             ' Arguments go in the order xmax, zmax, xmin, zmin.
-            ModuleCadutaMAssi.MassimiVers(xmax_s, zmax_s, xmin_s, zmin_s)
+            ModuleCadutaMassi.MassimiVers(xmax_s, zmax_s, xmin_s, zmin_s)
             ' The radius is 1/150 of the larger extent of the whole slope, with a floor of
             ' 0.01. For a slope 300 wide and 90 high it is 300 / 150 = 2.0.
             rad = Convert.ToSingle(Math.Max(xmax_s - xmin_s, zmax_s - zmin_s) / 150)

@@ -115,103 +115,103 @@ Partial Public Class CadutaMassi
     Public Sub ImpostaTuttoCM()
 
         c_M_x.NumGrandezza = UMisGrandezza.Lunghezza
-        c_M_x.NumOpzioni.Arrotondamento = 0
+        c_M_x.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_M_x.NumIndiceUnita = 1 'm
 
         c_M_y.NumGrandezza = UMisGrandezza.Lunghezza
-        c_M_y.NumOpzioni.Arrotondamento = 0
+        c_M_y.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_M_y.NumIndiceUnita = 1 'm
 
         c_M_xi.NumGrandezza = UMisGrandezza.Lunghezza
-        c_M_xi.NumOpzioni.Arrotondamento = 0
+        c_M_xi.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_M_xi.NumIndiceUnita = 1 'm
 
         c_M_yi.NumGrandezza = UMisGrandezza.Lunghezza
-        c_M_yi.NumOpzioni.Arrotondamento = 0
+        c_M_yi.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_M_yi.NumIndiceUnita = 1 'm
 
         c_M_Vh.NumGrandezza = UMisGrandezza.Velocita
-        c_M_Vh.NumOpzioni.Arrotondamento = 0
+        c_M_Vh.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_M_Vh.NumIndiceUnita = 2 'm/s
 
         c_M_Vv.NumGrandezza = UMisGrandezza.Velocita
-        c_M_Vv.NumOpzioni.Arrotondamento = 0
+        c_M_Vv.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_M_Vv.NumIndiceUnita = 2 'm/s
 
         c_M_Vh_sdv.NumGrandezza = UMisGrandezza.Velocita
-        c_M_Vh_sdv.NumOpzioni.Arrotondamento = 0
+        c_M_Vh_sdv.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_M_Vh_sdv.NumIndiceUnita = 2 'm/s
 
         c_M_Vv_sdv.NumGrandezza = UMisGrandezza.Velocita
-        c_M_Vv_sdv.NumOpzioni.Arrotondamento = 0
+        c_M_Vv_sdv.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_M_Vv_sdv.NumIndiceUnita = 2 'm/s
 
         c_ris_scivXtem.NumGrandezza = UMisGrandezza.Tempo
-        c_ris_scivXtem.NumOpzioni.Arrotondamento = 0
+        c_ris_scivXtem.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_ris_scivXtem.NumIndiceUnita = 0 's
 
         c_ris_scivXdis.NumGrandezza = UMisGrandezza.Nessuna
-        c_ris_scivXdis.NumOpzioni.Arrotondamento = 0
+        c_ris_scivXdis.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_ris_scivXdis.NumIndiceUnita = 2 'm
 
         c_ris_scivXvel.NumGrandezza = UMisGrandezza.Velocita
-        c_ris_scivXvel.NumOpzioni.Arrotondamento = 0
+        c_ris_scivXvel.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_ris_scivXvel.NumIndiceUnita = 2 'm/s
 
         c_ris_stopXvel.NumGrandezza = UMisGrandezza.Velocita
-        c_ris_stopXvel.NumOpzioni.Arrotondamento = 0
+        c_ris_stopXvel.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_ris_stopXvel.NumIndiceUnita = 2 'm/s
 
         c_ris_stopXen.NumGrandezza = UMisGrandezza.Nessuna
-        c_ris_stopXen.NumOpzioni.Arrotondamento = 0
+        c_ris_stopXen.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
 
         num_cspro.NumGrandezza = UMisGrandezza.Nessuna
-        num_cspro.NumOpzioni.Arrotondamento = 0
+        num_cspro.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
 
 
         c_ris_rnv_k.NumGrandezza = UMisGrandezza.Velocita
-        c_ris_rnv_k.NumOpzioni.Arrotondamento = 0
+        c_ris_rnv_k.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_ris_rnv_k.NumIndiceUnita = 2 'm/s
 
         c_ris_rnm_k.NumGrandezza = UMisGrandezza.Massa
-        c_ris_rnm_k.NumOpzioni.Arrotondamento = 0
+        c_ris_rnm_k.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_ris_rnm_k.NumIndiceUnita = 0 'kg
 
         c_oc_crsp_cff.NumGrandezza = UMisGrandezza.Velocita
-        c_oc_crsp_cff.NumOpzioni.Arrotondamento = 0
+        c_oc_crsp_cff.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_oc_crsp_cff.NumIndiceUnita = 2 'm/s
 
         c_oc_crsp_csf.NumGrandezza = UMisGrandezza.Velocita
-        c_oc_crsp_csf.NumOpzioni.Arrotondamento = 0
+        c_oc_crsp_csf.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_oc_crsp_csf.NumIndiceUnita = 2 'm/s
 
         c_oc_crsp_cvn.NumGrandezza = UMisGrandezza.Velocita
-        c_oc_crsp_cvn.NumOpzioni.Arrotondamento = 0
+        c_oc_crsp_cvn.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_oc_crsp_cvn.NumIndiceUnita = 2 'm/s
         '----------------
         c_bar_fs_grt.NumGrandezza = UMisGrandezza.Nessuna
-        c_bar_fs_grt.NumOpzioni.Arrotondamento = 0
+        c_bar_fs_grt.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
 
         c_bar_fs_gdb.NumGrandezza = UMisGrandezza.Nessuna
-        c_bar_fs_gdb.NumOpzioni.Arrotondamento = 0
+        c_bar_fs_gdb.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
 
         c_bar_fs_gvb.NumGrandezza = UMisGrandezza.Nessuna
-        c_bar_fs_gvb.NumOpzioni.Arrotondamento = 0
+        c_bar_fs_gvb.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
 
         c_bar_fs_gpb.NumGrandezza = UMisGrandezza.Nessuna
-        c_bar_fs_gpb.NumOpzioni.Arrotondamento = 0
+        c_bar_fs_gpb.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
 
         c_bar_fs_gmo.NumGrandezza = UMisGrandezza.Nessuna
-        c_bar_fs_gmo.NumOpzioni.Arrotondamento = 0
+        c_bar_fs_gmo.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
 
         c_bar_fs_gei.NumGrandezza = UMisGrandezza.Nessuna
-        c_bar_fs_gei.NumOpzioni.Arrotondamento = 0
+        c_bar_fs_gei.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
 
         c_bar_fs_gba.NumGrandezza = UMisGrandezza.Nessuna
-        c_bar_fs_gba.NumOpzioni.Arrotondamento = 0
+        c_bar_fs_gba.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
 
         c_bar_fs_gbr.NumGrandezza = UMisGrandezza.Nessuna
-        c_bar_fs_gbr.NumOpzioni.Arrotondamento = 0
+        c_bar_fs_gbr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
 
     End Sub
     ''' <summary>

@@ -312,7 +312,7 @@ Partial Public Class CadutaMassi
     End Sub
     Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
         'inserisci barriera
-        If cm_bar_num >= 80 Then
+        If cm_bar_num >= DIM007 Then
             MessageBox.Show("Raggiunto il numero massimo di zone di barriere.", g_dp.TitoloProg, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If

@@ -1,21 +1,11 @@
 Imports OmniaIS
 Imports OmniaIS.Cad
-Imports OmniaIS.Ogr
-Imports OmniaIS.GR
 Imports CalroRia.Module1_grc
-Imports CalroRia.ModuleCadutaMAssi
-Imports CalroRia.ModuleGrafici
+Imports CalroRia.ModuleCadutaMassi
 Imports System.Math
 
 Partial Public Class CadutaMassi
     Inherits System.Windows.Forms.Form
-
-#Region " variabili "
-#End Region
-
-#Region " windows form designer "
-
-#End Region
 
 #Region " gestione Barriere "
     ''' <summary>
@@ -46,8 +36,8 @@ Partial Public Class CadutaMassi
             CtrGri_bar.GriTitoloColonne(0).Titolo = "Xb"
             CtrGri_bar.GriTitoloColonne(0).Descrizione = "coordinata X base barriera"
             CtrGri_bar.GriTitoloColonne(0).TipoDatoGrandezza = UMisGrandezza.Lunghezza
-            CtrGri_bar.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.numero
-            CtrGri_bar.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.ConVirgola
+            CtrGri_bar.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Numero
+            CtrGri_bar.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
             CtrGri_bar.GriTitoloColonne(0).TipoDatoIndiceUnita = 1
             CtrGri_bar.GriTitoloColonne(0).Larghezza = 40
             CtrGri_bar.GriTitoloColonne(0).ColSfondo = Color.LightCyan
@@ -56,8 +46,8 @@ Partial Public Class CadutaMassi
             CtrGri_bar.GriTitoloColonne(1).Titolo = "Zb"
             CtrGri_bar.GriTitoloColonne(1).Descrizione = "coordinata Z base barriera (calcolata automaticamente"
             CtrGri_bar.GriTitoloColonne(1).TipoDatoGrandezza = UMisGrandezza.Lunghezza
-            CtrGri_bar.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.numero
-            CtrGri_bar.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.ConVirgola
+            CtrGri_bar.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.Numero
+            CtrGri_bar.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
             CtrGri_bar.GriTitoloColonne(1).TipoDatoIndiceUnita = 1
             CtrGri_bar.GriTitoloColonne(1).Larghezza = 40
             CtrGri_bar.GriTitoloColonne(1).ColSfondo = Color.LightCyan
@@ -66,8 +56,8 @@ Partial Public Class CadutaMassi
             CtrGri_bar.GriTitoloColonne(2).Titolo = "Xt"
             CtrGri_bar.GriTitoloColonne(2).Descrizione = "coordinata X testa barriera"
             CtrGri_bar.GriTitoloColonne(2).TipoDatoGrandezza = UMisGrandezza.Lunghezza
-            CtrGri_bar.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.numero
-            CtrGri_bar.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.ConVirgola
+            CtrGri_bar.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.Numero
+            CtrGri_bar.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
             CtrGri_bar.GriTitoloColonne(2).TipoDatoIndiceUnita = 1
             CtrGri_bar.GriTitoloColonne(2).Larghezza = 40
             CtrGri_bar.GriTitoloColonne(2).ColSfondo = Color.LightCyan
@@ -76,8 +66,8 @@ Partial Public Class CadutaMassi
             CtrGri_bar.GriTitoloColonne(3).Titolo = "Zt"
             CtrGri_bar.GriTitoloColonne(3).Descrizione = "coordinata Z yesta barriera"
             CtrGri_bar.GriTitoloColonne(3).TipoDatoGrandezza = UMisGrandezza.Lunghezza
-            CtrGri_bar.GriTitoloColonne(3).TipoDato = CtrGriStringhe.TabTipoDato.numero
-            CtrGri_bar.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.ConVirgola
+            CtrGri_bar.GriTitoloColonne(3).TipoDato = CtrGriStringhe.TabTipoDato.Numero
+            CtrGri_bar.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
             CtrGri_bar.GriTitoloColonne(3).TipoDatoIndiceUnita = 1
             CtrGri_bar.GriTitoloColonne(3).Larghezza = 40
             CtrGri_bar.GriTitoloColonne(3).ColSfondo = Color.LightCyan
@@ -85,14 +75,14 @@ Partial Public Class CadutaMassi
             'stringa
             CtrGri_bar.GriTitoloColonne(4).Titolo = "descrizione"
             CtrGri_bar.GriTitoloColonne(4).Descrizione = "descrizione della barriera"
-            CtrGri_bar.GriTitoloColonne(4).TipoDato = CtrGriStringhe.TabTipoDato.stringa
+            CtrGri_bar.GriTitoloColonne(4).TipoDato = CtrGriStringhe.TabTipoDato.Stringa
             CtrGri_bar.GriTitoloColonne(4).Larghezza = 100
             CtrGri_bar.GriTitoloColonne(4).ColSfondo = Color.LightCyan
 
             'elenco
             CtrGri_bar.GriTitoloColonne(5).Titolo = "Verifica"
             CtrGri_bar.GriTitoloColonne(5).Descrizione = "tipo di verifica da eseguire per la barriera"
-            CtrGri_bar.GriTitoloColonne(5).TipoDato = CtrGriStringhe.TabTipoDato.elenco
+            CtrGri_bar.GriTitoloColonne(5).TipoDato = CtrGriStringhe.TabTipoDato.Elenco
             CtrGri_bar.GriTitoloColonne(5).TipoDatoElenco = New String() {"Nessuna", "MEL da energia", "MEL da velocità"}
             CtrGri_bar.GriTitoloColonne(5).Larghezza = 100
             CtrGri_bar.GriTitoloColonne(5).ColSfondo = Color.LightGray
@@ -101,8 +91,8 @@ Partial Public Class CadutaMassi
             CtrGri_bar.GriTitoloColonne(6).Titolo = "SEL"
             CtrGri_bar.GriTitoloColonne(6).Descrizione = "livello di energia di servizio"
             CtrGri_bar.GriTitoloColonne(6).TipoDatoGrandezza = UMisGrandezza.Energia
-            CtrGri_bar.GriTitoloColonne(6).TipoDato = CtrGriStringhe.TabTipoDato.numero
-            CtrGri_bar.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.ConVirgola
+            CtrGri_bar.GriTitoloColonne(6).TipoDato = CtrGriStringhe.TabTipoDato.Numero
+            CtrGri_bar.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
             CtrGri_bar.GriTitoloColonne(6).TipoDatoIndiceUnita = 1
             CtrGri_bar.GriTitoloColonne(6).Larghezza = 50
             CtrGri_bar.GriTitoloColonne(6).ColSfondo = Color.LightCyan
@@ -111,8 +101,8 @@ Partial Public Class CadutaMassi
             CtrGri_bar.GriTitoloColonne(7).Titolo = "MEL"
             CtrGri_bar.GriTitoloColonne(7).Descrizione = "livello massimo di energia"
             CtrGri_bar.GriTitoloColonne(7).TipoDatoGrandezza = UMisGrandezza.Energia
-            CtrGri_bar.GriTitoloColonne(7).TipoDato = CtrGriStringhe.TabTipoDato.numero
-            CtrGri_bar.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.ConVirgola
+            CtrGri_bar.GriTitoloColonne(7).TipoDato = CtrGriStringhe.TabTipoDato.Numero
+            CtrGri_bar.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
             CtrGri_bar.GriTitoloColonne(7).TipoDatoIndiceUnita = 1
             CtrGri_bar.GriTitoloColonne(7).Larghezza = 50
             CtrGri_bar.GriTitoloColonne(7).ColSfondo = Color.LightCyan
@@ -121,8 +111,8 @@ Partial Public Class CadutaMassi
             CtrGri_bar.GriTitoloColonne(8).Titolo = "%h sup"
             CtrGri_bar.GriTitoloColonne(8).Descrizione = "percentuale dell'altezza della barriera corrispondente all'inizio della ""zona superiore"""
             CtrGri_bar.GriTitoloColonne(8).TipoDatoGrandezza = UMisGrandezza.Nessuna
-            CtrGri_bar.GriTitoloColonne(8).TipoDato = CtrGriStringhe.TabTipoDato.numero
-            CtrGri_bar.GriTitoloColonne(8).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.ConVirgola
+            CtrGri_bar.GriTitoloColonne(8).TipoDato = CtrGriStringhe.TabTipoDato.Numero
+            CtrGri_bar.GriTitoloColonne(8).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
             CtrGri_bar.GriTitoloColonne(8).Larghezza = 40
             CtrGri_bar.GriTitoloColonne(8).ColSfondo = Color.LightGray
 
@@ -130,8 +120,8 @@ Partial Public Class CadutaMassi
             CtrGri_bar.GriTitoloColonne(9).Titolo = "coe0"
             CtrGri_bar.GriTitoloColonne(9).Descrizione = "coefficiente per ricavare SEL e MEL nella ""zona superiore"" (estremo in basso)"""
             CtrGri_bar.GriTitoloColonne(9).TipoDatoGrandezza = UMisGrandezza.Nessuna
-            CtrGri_bar.GriTitoloColonne(9).TipoDato = CtrGriStringhe.TabTipoDato.numero
-            CtrGri_bar.GriTitoloColonne(9).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.ConVirgola
+            CtrGri_bar.GriTitoloColonne(9).TipoDato = CtrGriStringhe.TabTipoDato.Numero
+            CtrGri_bar.GriTitoloColonne(9).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
             CtrGri_bar.GriTitoloColonne(9).Larghezza = 40
             CtrGri_bar.GriTitoloColonne(9).ColSfondo = Color.LightGray
 
@@ -139,15 +129,15 @@ Partial Public Class CadutaMassi
             CtrGri_bar.GriTitoloColonne(10).Titolo = "coe1"
             CtrGri_bar.GriTitoloColonne(10).Descrizione = "coefficiente per ricavare SEL e MEL nella ""zona superiore"" (estremo in alto)"""
             CtrGri_bar.GriTitoloColonne(10).TipoDatoGrandezza = UMisGrandezza.Nessuna
-            CtrGri_bar.GriTitoloColonne(10).TipoDato = CtrGriStringhe.TabTipoDato.numero
-            CtrGri_bar.GriTitoloColonne(10).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.ConVirgola
+            CtrGri_bar.GriTitoloColonne(10).TipoDato = CtrGriStringhe.TabTipoDato.Numero
+            CtrGri_bar.GriTitoloColonne(10).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
             CtrGri_bar.GriTitoloColonne(10).Larghezza = 40
             CtrGri_bar.GriTitoloColonne(10).ColSfondo = Color.LightGray
 
             'elenco coefficienti 
             CtrGri_bar.GriTitoloColonne(11).Titolo = "Coefficienti"
             CtrGri_bar.GriTitoloColonne(11).Descrizione = "coefficienti di sicurezza da adottare per la verifica della barriera"
-            CtrGri_bar.GriTitoloColonne(11).TipoDato = CtrGriStringhe.TabTipoDato.elenco
+            CtrGri_bar.GriTitoloColonne(11).TipoDato = CtrGriStringhe.TabTipoDato.Elenco
             CtrGri_bar.GriTitoloColonne(11).Larghezza = 100
             CtrGri_bar.GriTitoloColonne(11).ColSfondo = Color.LightGray
 
@@ -223,24 +213,24 @@ Partial Public Class CadutaMassi
         Else
             modoVert = 2
         End If
-        ModuleCadutaMAssi.DisegnaVersante(cad_cm, modoVert, cb_quoFron.Checked, True, CSng(cb_tnc.Value))
+        ModuleCadutaMassi.DisegnaVersante(cad_cm, modoVert, cb_quoFron.Checked, True, cb_tnc.Value)
 
         'disegna la foresta
-        ModuleCadutaMAssi.DisegnaForesta(cad_cm, True)
+        ModuleCadutaMassi.DisegnaForesta(cad_cm, True)
 
         'disegna carter 
         If cb_carter.Checked Then
             cad_cm.CadLivelli.Attiva("info1")
-            ModuleCadutaMAssi.DisegnaInfoTer(cad_cm)
+            ModuleCadutaMassi.DisegnaInfoTer(cad_cm)
         End If
 
         'disegna masso
         cad_cm.CadLivelli.Attiva("masso")
-        ModuleCadutaMAssi.DisegnaMasso(cad_cm, cb_coordVert.Checked, modoVert, CSng(cb_tnc.Value))
+        ModuleCadutaMassi.DisegnaMasso(cad_cm, cb_coordVert.Checked, modoVert, cb_tnc.Value)
 
         'disegna barriera
         cad_cm.CadLivelli.Attiva("barriere")
-        ModuleCadutaMAssi.DisegnaBarriera(cad_cm, cb_numVert.Checked, cb_coordVert.Checked, CSng(cb_tnc.Value))
+        ModuleCadutaMassi.DisegnaBarriera(cad_cm, cb_numVert.Checked, cb_coordVert.Checked, cb_tnc.Value)
 
         'disegna traiettoria
         If cb_traiett.Checked Then
@@ -250,23 +240,23 @@ Partial Public Class CadutaMassi
                 cad_cm.CadLivelli.Attiva("Traiettoria")
                 If rb_dtra_ene.Checked Then
                     'colorata con barriera del SEL o del MEL
-                    ModuleCadutaMAssi.DisegnaTraiettorie(cad_cm, 3)
+                    ModuleCadutaMassi.DisegnaTraiettorie(cad_cm, 3)
                 ElseIf rb_dtra_vel.Checked Then
                     'colorata con barriera del velocità
-                    ModuleCadutaMAssi.DisegnaTraiettorie(cad_cm, 2)
+                    ModuleCadutaMassi.DisegnaTraiettorie(cad_cm, 2)
                 ElseIf rb_dtra_dori.Checked Then
                     'colorata con barriera deviatore orizzontale
-                    ModuleCadutaMAssi.DisegnaTraiettorie(cad_cm, 4)
+                    ModuleCadutaMassi.DisegnaTraiettorie(cad_cm, 4)
                 Else
                     'monocolore
-                    ModuleCadutaMAssi.DisegnaTraiettorie(cad_cm, 0)
+                    ModuleCadutaMassi.DisegnaTraiettorie(cad_cm, 0)
                 End If
             End If
         End If
 
         'disegna i grafici
         If cb_ris_enCin.Checked OrElse cb_ris_velo.Checked OrElse cb_ris_alPro.Checked OrElse cb_ris_nuMas.Checked Then
-            ModuleCadutaMAssi.DisegnaGrafici(cad_cm, cb_ris_enCin.Checked, cb_ris_velo.Checked, cb_ris_alPro.Checked, cb_ris_nuMas.Checked, g_dp.CodiceLingua)
+            ModuleCadutaMassi.DisegnaGrafici(cad_cm, cb_ris_enCin.Checked, cb_ris_velo.Checked, cb_ris_alPro.Checked, cb_ris_nuMas.Checked, g_dp.CodiceLingua)
         End If
 
         cad_cm.CadSospendiDisegno = False

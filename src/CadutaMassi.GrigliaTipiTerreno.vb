@@ -1,5 +1,3 @@
-Imports IS_OmniaISBase.OmniaIS.Base
-Imports IS_Norme.OmniaIS.Normalizzazione
 
 
 Partial Public Class CadutaMassi
@@ -43,15 +41,15 @@ Partial Public Class CadutaMassi
                 .GriTitoloColonne(0).Descrizione = "descrizione del tipo terreno"
                 ' Column 0 is of string type and is filled with GriValoreStringa. The other data
                 ' columns are filled with GriValoreNumero.
-                .GriTitoloColonne(0).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.stringa
+                .GriTitoloColonne(0).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.Stringa
                 .GriTitoloColonne(0).Larghezza = 120
                 .GriTitoloColonne(0).ColSfondo = Color.LightCyan
 
                 ' colonna N° 1
                 .GriTitoloColonne(1).Titolo = "Rn"
                 .GriTitoloColonne(1).Descrizione = "coeff. di restituzione ""normale"""
-                .GriTitoloColonne(1).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.numero
-                .GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = OmniaIS.UMis.OpzTestoNumero.MetodoArrotondamento.OpzNum_ArrotoSemplice
+                .GriTitoloColonne(1).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.Numero
+                .GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = OmniaIS.UMis.OpzTestoNumero.MetodoArrotondamento.Normale
                 .GriTitoloColonne(2).TipoDatoGrandezza = OmniaIS.UMisGrandezza.Nessuna
                 .GriTitoloColonne(1).Larghezza = 30
                 .GriTitoloColonne(1).ColSfondo = Color.LightCyan
@@ -59,8 +57,8 @@ Partial Public Class CadutaMassi
                 ' colonna N° 2
                 .GriTitoloColonne(2).Titolo = "Sdv"
                 .GriTitoloColonne(2).Descrizione = """deviatorico"" di Rn"
-                .GriTitoloColonne(2).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.numero
-                .GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = OmniaIS.UMis.OpzTestoNumero.MetodoArrotondamento.OpzNum_ArrotoSemplice
+                .GriTitoloColonne(2).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.Numero
+                .GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = OmniaIS.UMis.OpzTestoNumero.MetodoArrotondamento.Normale
                 .GriTitoloColonne(2).TipoDatoUnitaMis = Nothing
                 .GriTitoloColonne(2).TipoDatoGrandezza = OmniaIS.UMisGrandezza.Nessuna
                 .GriTitoloColonne(2).Larghezza = 30
@@ -69,8 +67,8 @@ Partial Public Class CadutaMassi
                 ' colonna N° 3
                 .GriTitoloColonne(3).Titolo = "Rt"
                 .GriTitoloColonne(3).Descrizione = "coeff. di restituzione ""tangenziale"""
-                .GriTitoloColonne(3).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.numero
-                .GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = OmniaIS.UMis.OpzTestoNumero.MetodoArrotondamento.OpzNum_ArrotoSemplice
+                .GriTitoloColonne(3).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.Numero
+                .GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = OmniaIS.UMis.OpzTestoNumero.MetodoArrotondamento.Normale
                 .GriTitoloColonne(3).TipoDatoUnitaMis = Nothing
                 .GriTitoloColonne(3).TipoDatoGrandezza = OmniaIS.UMisGrandezza.Nessuna
                 .GriTitoloColonne(3).Larghezza = 30
@@ -79,8 +77,8 @@ Partial Public Class CadutaMassi
                 ' colonna N° 4
                 .GriTitoloColonne(4).Titolo = "Sdv"
                 .GriTitoloColonne(4).Descrizione = """deviatorico"" di Rt"
-                .GriTitoloColonne(4).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.numero
-                .GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = OmniaIS.UMis.OpzTestoNumero.MetodoArrotondamento.OpzNum_ArrotoSemplice
+                .GriTitoloColonne(4).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.Numero
+                .GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = OmniaIS.UMis.OpzTestoNumero.MetodoArrotondamento.Normale
                 .GriTitoloColonne(4).TipoDatoUnitaMis = Nothing
                 .GriTitoloColonne(4).TipoDatoGrandezza = OmniaIS.UMisGrandezza.Nessuna
                 .GriTitoloColonne(4).Larghezza = 30
@@ -89,8 +87,8 @@ Partial Public Class CadutaMassi
                 ' colonna N° 5
                 .GriTitoloColonne(5).Titolo = "Delta"
                 .GriTitoloColonne(5).Descrizione = "angolo di attrito"
-                .GriTitoloColonne(5).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.numero
-                .GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = OmniaIS.UMis.OpzTestoNumero.MetodoArrotondamento.OpzNum_ArrotoSemplice
+                .GriTitoloColonne(5).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.Numero
+                .GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = OmniaIS.UMis.OpzTestoNumero.MetodoArrotondamento.Normale
                 .GriTitoloColonne(5).TipoDatoUnitaMis = Nothing
                 ' Delta is tagged as a plane angle, so its display follows the angle unit handling
                 ' of the grid control rather than a fixed unit.
@@ -101,8 +99,8 @@ Partial Public Class CadutaMassi
                 ' colonna N° 6
                 .GriTitoloColonne(6).Titolo = "Sdv"
                 .GriTitoloColonne(6).Descrizione = """deviatorico"" di Delta"
-                .GriTitoloColonne(6).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.numero
-                .GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = OmniaIS.UMis.OpzTestoNumero.MetodoArrotondamento.OpzNum_ArrotoSemplice
+                .GriTitoloColonne(6).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.Numero
+                .GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = OmniaIS.UMis.OpzTestoNumero.MetodoArrotondamento.Normale
                 .GriTitoloColonne(6).TipoDatoUnitaMis = Nothing
                 ' The deviation of Delta carries the same quantity as Delta, so both show in the
                 ' same angle unit.
@@ -113,8 +111,8 @@ Partial Public Class CadutaMassi
                 ' colonna N° 7
                 .GriTitoloColonne(7).Titolo = "Mu"
                 .GriTitoloColonne(7).Descrizione = "coefficiente di attrito volvente"
-                .GriTitoloColonne(7).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.numero
-                .GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = OmniaIS.UMis.OpzTestoNumero.MetodoArrotondamento.OpzNum_ArrotoSemplice
+                .GriTitoloColonne(7).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.Numero
+                .GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = OmniaIS.UMis.OpzTestoNumero.MetodoArrotondamento.Normale
                 .GriTitoloColonne(7).TipoDatoUnitaMis = Nothing
                 .GriTitoloColonne(7).TipoDatoGrandezza = OmniaIS.UMisGrandezza.Nessuna
                 .GriTitoloColonne(7).Larghezza = 40
@@ -123,8 +121,8 @@ Partial Public Class CadutaMassi
                 ' colonna N° 8
                 .GriTitoloColonne(8).Titolo = "Sdv"
                 .GriTitoloColonne(8).Descrizione = """deviatorico"" di Mu"
-                .GriTitoloColonne(8).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.numero
-                .GriTitoloColonne(8).TipoDatoOpzioniNumero.Arrotondamento = OmniaIS.UMis.OpzTestoNumero.MetodoArrotondamento.OpzNum_ArrotoSemplice
+                .GriTitoloColonne(8).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.Numero
+                .GriTitoloColonne(8).TipoDatoOpzioniNumero.Arrotondamento = OmniaIS.UMis.OpzTestoNumero.MetodoArrotondamento.Normale
                 .GriTitoloColonne(8).TipoDatoUnitaMis = Nothing
                 .GriTitoloColonne(8).TipoDatoGrandezza = OmniaIS.UMisGrandezza.Nessuna
                 .GriTitoloColonne(8).Larghezza = 40
@@ -133,8 +131,8 @@ Partial Public Class CadutaMassi
                 ' colonna N° 9
                 .GriTitoloColonne(9).Titolo = "S"
                 .GriTitoloColonne(9).Descrizione = "rugosità (altezza massima delle asperità sulla linea media)"
-                .GriTitoloColonne(9).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.numero
-                .GriTitoloColonne(9).TipoDatoOpzioniNumero.Arrotondamento = OmniaIS.UMis.OpzTestoNumero.MetodoArrotondamento.OpzNum_ArrotoSemplice
+                .GriTitoloColonne(9).TipoDato = OmniaIS.CtrGriStringhe.TabTipoDato.Numero
+                .GriTitoloColonne(9).TipoDatoOpzioniNumero.Arrotondamento = OmniaIS.UMis.OpzTestoNumero.MetodoArrotondamento.Normale
                 .GriTitoloColonne(9).TipoDatoUnitaMis = Nothing
                 ' Roughness is tagged as a length, unlike the dimensionless coefficients in
                 ' columns 1 to 4 and 7 to 8.

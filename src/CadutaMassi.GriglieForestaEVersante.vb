@@ -36,7 +36,7 @@ Partial Public Class CadutaMassi
                 CtrGri_TipFor.GriTitoloColonne(1).Titolo = "Hz"
                 CtrGri_TipFor.GriTitoloColonne(1).Descrizione = "altezza media"
                 CtrGri_TipFor.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.Numero
-                CtrGri_TipFor.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.metArr
+                CtrGri_TipFor.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
                 CtrGri_TipFor.GriTitoloColonne(1).TipoDatoGrandezza = UMisGrandezza.Lunghezza
                 CtrGri_TipFor.GriTitoloColonne(1).Larghezza = 30
                 CtrGri_TipFor.GriTitoloColonne(1).ColSfondo = Color.LightCyan
@@ -44,7 +44,7 @@ Partial Public Class CadutaMassi
                 CtrGri_TipFor.GriTitoloColonne(2).Titolo = "Sdv"
                 CtrGri_TipFor.GriTitoloColonne(2).Descrizione = """deviatorico"" di Hz"
                 CtrGri_TipFor.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.Numero
-                CtrGri_TipFor.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.metArr
+                CtrGri_TipFor.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
                 CtrGri_TipFor.GriTitoloColonne(2).TipoDatoGrandezza = UMisGrandezza.Lunghezza
                 CtrGri_TipFor.GriTitoloColonne(2).Larghezza = 30
                 CtrGri_TipFor.GriTitoloColonne(2).ColSfondo = Color.LightCyan
@@ -53,7 +53,7 @@ Partial Public Class CadutaMassi
                 CtrGri_TipFor.GriTitoloColonne(3).Titolo = "Mux [kN*s/m2]"
                 CtrGri_TipFor.GriTitoloColonne(3).Descrizione = "coeff. di viscosità X [kN*s/m2]"
                 CtrGri_TipFor.GriTitoloColonne(3).TipoDato = CtrGriStringhe.TabTipoDato.Numero
-                CtrGri_TipFor.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.metArr
+                CtrGri_TipFor.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
                 CtrGri_TipFor.GriTitoloColonne(3).TipoDatoGrandezza = UMisGrandezza.Nessuna
                 CtrGri_TipFor.GriTitoloColonne(3).Larghezza = 30
                 CtrGri_TipFor.GriTitoloColonne(3).ColSfondo = Color.LightCyan
@@ -61,7 +61,7 @@ Partial Public Class CadutaMassi
                 CtrGri_TipFor.GriTitoloColonne(4).Titolo = "Sdv"
                 CtrGri_TipFor.GriTitoloColonne(4).Descrizione = """deviatorico"" di Mux"
                 CtrGri_TipFor.GriTitoloColonne(4).TipoDato = CtrGriStringhe.TabTipoDato.Numero
-                CtrGri_TipFor.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.metArr
+                CtrGri_TipFor.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
                 CtrGri_TipFor.GriTitoloColonne(4).TipoDatoGrandezza = UMisGrandezza.Nessuna
                 CtrGri_TipFor.GriTitoloColonne(4).Larghezza = 30
                 CtrGri_TipFor.GriTitoloColonne(4).ColSfondo = Color.LightCyan
@@ -69,7 +69,7 @@ Partial Public Class CadutaMassi
                 CtrGri_TipFor.GriTitoloColonne(5).Titolo = "Muy [kN*s/m2]"
                 CtrGri_TipFor.GriTitoloColonne(5).Descrizione = "coeff. di viscosità Y [kN*s/m2]"
                 CtrGri_TipFor.GriTitoloColonne(5).TipoDato = CtrGriStringhe.TabTipoDato.Numero
-                CtrGri_TipFor.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.metArr
+                CtrGri_TipFor.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
                 CtrGri_TipFor.GriTitoloColonne(5).TipoDatoGrandezza = UMisGrandezza.Nessuna
                 CtrGri_TipFor.GriTitoloColonne(5).Larghezza = 40
                 CtrGri_TipFor.GriTitoloColonne(5).ColSfondo = Color.LightCyan
@@ -77,7 +77,7 @@ Partial Public Class CadutaMassi
                 CtrGri_TipFor.GriTitoloColonne(6).Titolo = "Sdv"
                 CtrGri_TipFor.GriTitoloColonne(6).Descrizione = """deviatorico"" di Muy"
                 CtrGri_TipFor.GriTitoloColonne(6).TipoDato = CtrGriStringhe.TabTipoDato.Numero
-                CtrGri_TipFor.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.metArr
+                CtrGri_TipFor.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
                 CtrGri_TipFor.GriTitoloColonne(6).TipoDatoGrandezza = UMisGrandezza.Nessuna
                 CtrGri_TipFor.GriTitoloColonne(6).Larghezza = 40
                 CtrGri_TipFor.GriTitoloColonne(6).ColSfondo = Color.LightCyan
@@ -85,7 +85,7 @@ Partial Public Class CadutaMassi
                 CtrGri_TipFor.GriTitoloColonne(7).Titolo = "col"
                 CtrGri_TipFor.GriTitoloColonne(7).Descrizione = "colore del tipo foresta" & _
                                                                 "(doppio click per cambiare)"
-                CtrGri_TipFor.GriTitoloColonne(7).TipoDato = CtrGriStringhe.TabTipoDato.TColor
+                CtrGri_TipFor.GriTitoloColonne(7).TipoDato = CtrGriStringhe.TabTipoDato.Colore
                 CtrGri_TipFor.GriTitoloColonne(7).Larghezza = 25
                 CtrGri_TipFor.GriTitoloColonne(7).ColSfondo = Color.LightCyan
 
@@ -142,7 +142,7 @@ Partial Public Class CadutaMassi
                 CtrGri_vers.GriTitoloColonne(0).Descrizione = "coordinata X del punto del versante"
                 CtrGri_vers.GriTitoloColonne(0).TipoDatoGrandezza = UMisGrandezza.Lunghezza
                 CtrGri_vers.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Numero
-                CtrGri_vers.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.metArr
+                CtrGri_vers.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
                 CtrGri_vers.GriTitoloColonne(0).TipoDatoIndiceUnita = 1
                 CtrGri_vers.GriTitoloColonne(0).Larghezza = 40
                 CtrGri_vers.GriTitoloColonne(0).ColSfondo = Color.LightCyan
@@ -151,7 +151,7 @@ Partial Public Class CadutaMassi
                 CtrGri_vers.GriTitoloColonne(1).Descrizione = "coordinata Z del punto del versante"
                 CtrGri_vers.GriTitoloColonne(1).TipoDatoGrandezza = UMisGrandezza.Lunghezza
                 CtrGri_vers.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.Numero
-                CtrGri_vers.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.metArr
+                CtrGri_vers.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
                 CtrGri_vers.GriTitoloColonne(1).TipoDatoIndiceUnita = 1
                 CtrGri_vers.GriTitoloColonne(1).Larghezza = 40
                 CtrGri_vers.GriTitoloColonne(1).ColSfondo = Color.LightCyan

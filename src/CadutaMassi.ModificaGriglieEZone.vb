@@ -44,7 +44,7 @@ Partial Public Class CadutaMassi
 
         ' The terrain table holds at most 200 types. A full table ignores the click with no
         ' message.
-        If cm_ter_Num >= 200 Then Return
+        If cm_ter_Num >= DIM006 Then Return
         ' Defaults for a new type. The user adjusts them in the grid afterwards.
         cm_ter_desc(cm_ter_Num) = "nuovo tipo"
         cm_ter_colr(cm_ter_Num) = Color.Black
@@ -167,12 +167,12 @@ Partial Public Class CadutaMassi
 
 #End Region
 
-#Region "Griglia Tipi Forzanti"
-    'Griglia Tipi Forzanti
+#Region "Griglia Tipi Foresta"
+    'Griglia Tipi Foresta
     '-----------------------------------------------------------------------
     Private Sub Button10_Click(sender As System.Object, e As System.EventArgs) Handles Button10.Click
 
-        ' At most 30 forcing types. A full table ignores the click.
+        ' At most 30 forest types. A full table ignores the click.
         If cm_for_nro >= 30 Then Return
         cm_for_desc(cm_for_nro) = "nuovo tipo"
         cm_for_colr(cm_for_nro) = Color.Green
@@ -192,7 +192,7 @@ Partial Public Class CadutaMassi
         Dim iis As Integer
         Dim i As Integer
 
-        ' At least one forcing type always remains.
+        ' At least one forest type always remains.
         If cm_for_nro <= 1 Then Return
         iis = cm_for_nro - 1
         ' With no selected row, iis is the last type, so the shift loop does nothing and the last
@@ -210,7 +210,7 @@ Partial Public Class CadutaMassi
             cm_for_my_sdev(i) = cm_for_my_sdev(i + 1)
         Next
 
-        ' Points whose forcing index equals iis are set back to type 0.
+        ' Points whose forest index equals iis are set back to type 0.
         ' Points on a later type follow it down one index.
         For i = 0 To cm_vrs_VertNum - 1
             If cm_vrs_PunFor(i) = iis Then cm_vrs_PunFor(i) = 0
@@ -290,7 +290,7 @@ Partial Public Class CadutaMassi
             Case 1
                 cm_vrs_VertZ(e.IRig) = e.ValoreNumeroNuovo
                 e.ConsentiModifica = True
-            ' Columns 2 and 3 store the picked list index directly as the terrain or forcing type
+            ' Columns 2 and 3 store the picked list index directly as the terrain or forest type
             ' of the point.
             Case 2
                 cm_vrs_PunTer(e.IRig) = e.ValoreElencoStringheNuovo

@@ -382,13 +382,13 @@ Partial Public Class CadutaMassi
         ' The first argument selects the colouring mode: 3 for energy, 2 for velocity, 4 for the
         ' dori option and 0 when none of these is checked.
         If rb_dtra_ene.Checked Then
-            DisegnaTraiettorieTR(cad_cm, 3, CSng(cb_tnc.Value))
+            DisegnaTraiettorieTR(cad_cm, 3, cb_tnc.Value)
         ElseIf rb_dtra_vel.Checked Then
-            DisegnaTraiettorieTR(cad_cm, 2, CSng(cb_tnc.Value))
+            DisegnaTraiettorieTR(cad_cm, 2, cb_tnc.Value)
         ElseIf rb_dtra_dori.Checked Then
-            DisegnaTraiettorieTR(cad_cm, 4, CSng(cb_tnc.Value))
+            DisegnaTraiettorieTR(cad_cm, 4, cb_tnc.Value)
         Else
-            DisegnaTraiettorieTR(cad_cm, 0, CSng(cb_tnc.Value))
+            DisegnaTraiettorieTR(cad_cm, 0, cb_tnc.Value)
         End If
 
         cad_cm.CadSospendiDisegno = False

@@ -20,7 +20,6 @@ Namespace OmniaIS
             Numero = 1
             Elenco = 2
             Colore = 3
-            TColor = 4
         End Enum
 
         ''' <summary>How a refused value is signalled: Grafica colours the cell; MessaggioBox_Celle shows a message box.</summary>
@@ -493,7 +492,7 @@ Namespace OmniaIS
                     If testo IsNot Nothing Then indice = IndiceInElenco(elenco, testo)
                     nuovoIndice = indice
                     nuovoTesto = If(indice >= 0 AndAlso indice < elenco.Length, elenco(indice), "")
-                Case TabTipoDato.Colore, TabTipoDato.TColor
+                Case TabTipoDato.Colore
                     nuovoColore = colore
                 Case Else
                     nuovoTesto = If(testo, "")
@@ -518,7 +517,7 @@ Namespace OmniaIS
                     Case TabTipoDato.Elenco
                         cella.Indice = nuovoIndice
                         cella.Testo = nuovoTesto
-                    Case TabTipoDato.Colore, TabTipoDato.TColor
+                    Case TabTipoDato.Colore
                         cella.Colore = nuovoColore
                     Case Else
                         cella.Testo = nuovoTesto
@@ -550,7 +549,7 @@ Namespace OmniaIS
             If col.SolaLettura Then Return
             Dim gen As Integer = m_generazione
             Select Case col.TipoDato
-                Case TabTipoDato.Colore, TabTipoDato.TColor
+                Case TabTipoDato.Colore
                     BeginInvoke(New Action(Sub() ScegliColore(r, c, gen)))
                 Case TabTipoDato.Elenco
                     BeginInvoke(New Action(Sub() ApriElenco(r, c, gen)))
@@ -758,8 +757,7 @@ Namespace OmniaIS
                 dc.DefaultCellStyle.Alignment = If(t.TipoDato = TabTipoDato.Numero, DataGridViewContentAlignment.MiddleRight,
                                                    DataGridViewContentAlignment.MiddleLeft)
                 ' Lists and colours are changed by a double click, not by typing.
-                dc.ReadOnly = t.SolaLettura OrElse t.TipoDato = TabTipoDato.Elenco OrElse t.TipoDato = TabTipoDato.Colore OrElse
-                              t.TipoDato = TabTipoDato.TColor
+                dc.ReadOnly = t.SolaLettura OrElse t.TipoDato = TabTipoDato.Elenco OrElse t.TipoDato = TabTipoDato.Colore
             End Using
             For r As Integer = 0 To m_righe.Count - 1
                 Dim cella As Cella = m_righe(r)(c)
@@ -790,7 +788,7 @@ Namespace OmniaIS
                     Dim elenco As String() = col.TipoDatoElenco
                     If cella.Indice >= 0 AndAlso cella.Indice < elenco.Length Then Return elenco(cella.Indice)
                     Return cella.Testo
-                Case TabTipoDato.Colore, TabTipoDato.TColor
+                Case TabTipoDato.Colore
                     Return ""
                 Case Else
                     Return cella.Testo
@@ -805,7 +803,7 @@ Namespace OmniaIS
             Dim testo As String = TestoCella(r, c)
             Using DaCodice()
                 Select Case m_colonne(c).TipoDato
-                    Case TabTipoDato.Colore, TabTipoDato.TColor
+                    Case TabTipoDato.Colore
                         dc.Style.BackColor = cella.Colore
                         dc.Style.SelectionBackColor = cella.Colore
                     Case Else

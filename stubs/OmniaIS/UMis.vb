@@ -48,17 +48,13 @@ Namespace OmniaIS
         Public Class OpzTestoNumero
 
             ''' <summary>
-            ''' Normale (and its synonyms OpzNum_ArrotoSemplice, metArr, ConVirgola) keeps the significant digits
-            ''' and drops trailing zeros; Decimali rounds to the decimals and drops trailing zeros; DecimaleFisso
-            ''' always writes the decimals.
+            ''' Normale keeps the significant digits and drops trailing zeros; Decimali rounds to the decimals and
+            ''' drops trailing zeros; DecimaleFisso always writes the decimals.
             ''' </summary>
             Public Enum MetodoArrotondamento
                 Normale = 0
                 DecimaleFisso = 1
                 Decimali = 2
-                OpzNum_ArrotoSemplice = 3
-                metArr = 4
-                ConVirgola = 5
             End Enum
 
             ''' <summary>Whether a value is flagged when written; only "no warning" is used.</summary>

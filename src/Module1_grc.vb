@@ -45,10 +45,6 @@ Public Module Module1_grc
     Public Const DIM011 As Integer = 100
     Public Const DIM012 As Integer = 30
     Public Const DIM013 As Integer = 30
-    ''' <summary>
-    ''' DIM014 equals 10 and is also used as a plain score value (for example in RMRCalcolaP3, P4
-    ''' and P5), so changing it changes those ratings as well as the array size.
-    ''' </summary>
     Public Const DIM014 As Integer = 10
 
 #Region "Dati geotecnici - RMR64"
@@ -1430,8 +1426,7 @@ Public Module Module1_grc
             Case RMRSceltaP1.Tra100E250
                 Return 12
             Case RMRSceltaP1.Tra50E100
-                ' Sets the return value instead of using Return; the result is still 7.
-                RMRCalcolaP1 = 7
+                Return 7
             Case RMRSceltaP1.Tra25E50
                 Return 4
             Case RMRSceltaP1.Tra5E25
@@ -1467,8 +1462,7 @@ Public Module Module1_grc
             Case RMRSceltaP3.Tra0p6E2
                 Return 15
             Case RMRSceltaP3.Tra0p2E0p6
-                ' DIM014 is 10, so this range scores 10.
-                Return DIM014
+                Return 10
             Case RMRSceltaP3.Tra60E200
                 Return 8
             Case RMRSceltaP3.MinoreDi60
@@ -1486,7 +1480,7 @@ Public Module Module1_grc
             Case RMRSceltaP4.PocoScabreS
                 Return 20
             Case RMRSceltaP4.Lisce
-                Return DIM014
+                Return 10
             Case RMRSceltaP4.RiempS
                 Return 0
         End Select
@@ -1498,7 +1492,7 @@ Public Module Module1_grc
             Case RMRSceltaP5.Nessuna
                 Return 15
             Case RMRSceltaP5.MinoreDi10
-                Return DIM014
+                Return 10
             Case RMRSceltaP5.Tra10E25
                 Return 7
             Case RMRSceltaP5.Tra25E125
@@ -1724,7 +1718,7 @@ Public Module Module1_grc
     End Enum
 
     ''' <summary>
-    ''' With DIM014 = 10 and DIM011 = 100, the upper bounds run 0.01, 0.1, 1, 4, 10, 40, 100, 400.
+    ''' The upper bounds run 0.01, 0.1, 1, 4, 10, 40, 100, 400.
     ''' </summary>
     Public Function QClasse(ByVal q As Double) As ClasseRilevataQ
         If q <= 0.01 Then
@@ -1735,11 +1729,11 @@ Public Module Module1_grc
             Return ClasseRilevataQ.MoltoScadente
         ElseIf q <= 4 Then
             Return ClasseRilevataQ.Scadente
-        ElseIf q <= DIM014 Then
+        ElseIf q <= 10 Then
             Return ClasseRilevataQ.Discreta
         ElseIf q <= 40 Then
             Return ClasseRilevataQ.Buona
-        ElseIf q <= DIM011 Then
+        ElseIf q <= 100 Then
             Return ClasseRilevataQ.MoltoBuona
         ElseIf q <= 400 Then
             Return ClasseRilevataQ.EstremamenteBuona
@@ -1858,7 +1852,7 @@ Public Module Module1_grc
             Case GSISceltaP3.Tra0p6E2
                 Return 15
             Case GSISceltaP3.Tra0p2E0p6
-                Return DIM014
+                Return 10
             Case GSISceltaP3.Tra60E200
                 Return 8
             Case GSISceltaP3.MinoreDi60
@@ -1876,7 +1870,7 @@ Public Module Module1_grc
             Case GSISceltaP4.PocoScabreS
                 Return 20
             Case GSISceltaP4.Lisce
-                Return DIM014
+                Return 10
             Case GSISceltaP4.RiempS
                 Return 0
         End Select
@@ -3240,7 +3234,7 @@ Public Module Module1_grc
             Case RMRSceltaP5.Nessuna
                 res = 15
             Case RMRSceltaP5.MinoreDi10
-                res = DIM014
+                res = 10
             Case RMRSceltaP5.Tra10E25
                 res = 7
             Case RMRSceltaP5.Tra25E125
@@ -3572,7 +3566,7 @@ Public Module Module1_grc
         cm_zd_di_pv(0) = 0.0025
         cm_zd_di_d(0) = 10.0
         cm_zd_di_d_Sdev(0) = 0.0
-        cm_zd_di_num(0) = DIM014
+        cm_zd_di_num(0) = 10
         cm_zd_di_velH(0) = 0.0
         cm_zd_di_velH_Sdev(0) = 0.0
         cm_zd_di_velV(0) = 0.0

@@ -307,11 +307,11 @@ Public Module Module1_grc
     Public g_dip(DIM001) As Double
     Public g_dipdir(DIM001) As Double
     Public g_nome(DIM001) As String
-    Public g_dip_mark_1_ As Double
-    Public g_dipdir_mark_1_ As Double
-    Public g_dip_mark_2_ As Double
-    Public g_dipdir_mark_2_ As Double
-    Public g_attrito_mark_ As Double
+    Public g_dip_mark_1 As Double
+    Public g_dipdir_mark_1 As Double
+    Public g_dip_mark_2 As Double
+    Public g_dipdir_mark_2 As Double
+    Public g_attrito_mark As Double
     ''' <summary>
     ''' Count of entries in the g_dip_markI arrays. ResetDatiGiaciture clears only this many before
     ''' setting it back to 1.
@@ -544,23 +544,23 @@ Public Module Module1_grc
 
     Public cm_usato As Boolean
     Public cm_vrs_VertNum As Integer   'numero vertici del Profilo
-    Public cm_vrs_VertX(1000) As Double
-    Public cm_vrs_VertZ(1000) As Double
-    Public cm_vrs_PunTer(1000) As Integer
-    Public cm_vrs_PunFor(1000) As Integer
+    Public cm_vrs_VertX(DIM005) As Double
+    Public cm_vrs_VertZ(DIM005) As Double
+    Public cm_vrs_PunTer(DIM005) As Integer
+    Public cm_vrs_PunFor(DIM005) As Integer
 
     Public cm_ter_Num As Integer      'numero tipi di terreno
-    Public cm_ter_desc(200) As String
-    Public cm_ter_colr(200) As Color
-    Public cm_ter_Rt(200) As Double    'coefficiente restituzione tangenziale
-    Public cm_ter_Rt_Sdev(200) As Double  ' e sua deviazione standard
-    Public cm_ter_Rn(200) As Double    'coefficiente restituzione normale
-    Public cm_ter_Rn_Sdev(200) As Double  ' e sua deviazione standard
-    Public cm_ter_De(200) As Double
-    Public cm_ter_De_Sdev(200) As Double  ' e sua deviazione standard
-    Public cm_ter_Mu(200) As Double
-    Public cm_ter_Mu_Sdev(200) As Double
-    Public cm_ter_Sr(200) As Double
+    Public cm_ter_desc(DIM006) As String
+    Public cm_ter_colr(DIM006) As Color
+    Public cm_ter_Rt(DIM006) As Double    'coefficiente restituzione tangenziale
+    Public cm_ter_Rt_Sdev(DIM006) As Double  ' e sua deviazione standard
+    Public cm_ter_Rn(DIM006) As Double    'coefficiente restituzione normale
+    Public cm_ter_Rn_Sdev(DIM006) As Double  ' e sua deviazione standard
+    Public cm_ter_De(DIM006) As Double
+    Public cm_ter_De_Sdev(DIM006) As Double  ' e sua deviazione standard
+    Public cm_ter_Mu(DIM006) As Double
+    Public cm_ter_Mu_Sdev(DIM006) As Double
+    Public cm_ter_Sr(DIM006) As Double
 
     Public cm_for_nro As Integer      'numero tipi di foresta
     Public cm_for_desc(30) As String
@@ -591,18 +591,18 @@ Public Module Module1_grc
     Public cm_zd_di_velV_Sdev(30) As Double
 
     Public cm_bar_num As Integer      'numero barriere
-    Public cm_bar_X0(80) As Double
-    Public cm_bar_Z0(80) As Double
-    Public cm_bar_X1(80) As Double
-    Public cm_bar_Z1(80) As Double
-    Public cm_bar_desc(80) As String    ' descrizioni
-    Public cm_bar_cat_Sel(80) As Double
-    Public cm_bar_cat_Mel(80) As Double
-    Public cm_bar_pzs(80) As Double
-    Public cm_bar_cs0(80) As Double
-    Public cm_bar_cs1(80) As Double
-    Public cm_bar_veri(80) As Integer
-    Public cm_bar_ifs(80) As Integer
+    Public cm_bar_X0(DIM007) As Double
+    Public cm_bar_Z0(DIM007) As Double
+    Public cm_bar_X1(DIM007) As Double
+    Public cm_bar_Z1(DIM007) As Double
+    Public cm_bar_desc(DIM007) As String    ' descrizioni
+    Public cm_bar_cat_Sel(DIM007) As Double
+    Public cm_bar_cat_Mel(DIM007) As Double
+    Public cm_bar_pzs(DIM007) As Double
+    Public cm_bar_cs0(DIM007) As Double
+    Public cm_bar_cs1(DIM007) As Double
+    Public cm_bar_veri(DIM007) As Integer
+    Public cm_bar_ifs(DIM007) As Integer
 
     Public cm_bar_Rn As Double     'coefficiente restituzione normale
     Public cm_bar_Rn_Sdv As Double     ' e sua deviazione standard
@@ -2417,12 +2417,10 @@ Public Module Module1_grc
         ' The face normal comes from the cross product of two edges leaving the same vertex; the
         ' areas take the absolute value, so the normal's sense does not matter.
         Dim norm_1 As G3dVettore
-        norm_1 = New G3dVettore
         norm_1 = (stc_bcn_bloc(6) - stc_bcn_bloc(1)).ProdVett(stc_bcn_bloc(3) - stc_bcn_bloc(1))
         norm_1.Versore()
 
         Dim norm_2 As G3dVettore
-        norm_2 = New G3dVettore
         norm_2 = (stc_bcn_bloc(6) - stc_bcn_bloc(5)).ProdVett(stc_bcn_bloc(3) - stc_bcn_bloc(5))
         norm_2.Versore()
 
@@ -2850,25 +2848,25 @@ Public Module Module1_grc
     ''' Cosine between bolt direction i and the J1 normal. TiranteMtNb does the same for J2.
     ''' </summary>
     Public Function TiranteMtNa(ByVal ind As Integer) As Double
-        Dim dir_a, dip_b As Double
-        dir_a = stc_j1_dipdir * Math.PI / 180
-        dip_b = stc_j1_dip * Math.PI / 180
+        Dim j_dp, j_di As Double
+        j_dp = stc_j1_dipdir * Math.PI / 180
+        j_di = stc_j1_dip * Math.PI / 180
         Dim theta As Double = stc_tir_dipdir(ind) * Math.PI / 180
         Dim psi As Double = stc_tir_dip(ind) * Math.PI / 180
 
         ' Bolt trend θ and plunge ψ against J1 dip direction and dip.
-        Return Math.Cos(psi) * Math.Sin(dip_b) * Math.Cos(theta - dir_a) - Math.Sin(psi) * Math.Cos(dip_b)
+        Return Math.Cos(psi) * Math.Sin(j_di) * Math.Cos(theta - j_dp) - Math.Sin(psi) * Math.Cos(j_di)
 
     End Function
 
     Public Function TiranteMtNb(ByVal ind As Integer) As Double
-        Dim dir_a, dip_b As Double
-        dir_a = stc_j2_dipdir * Math.PI / 180
-        dip_b = stc_j2_dip * Math.PI / 180
+        Dim j_dp, j_di As Double
+        j_dp = stc_j2_dipdir * Math.PI / 180
+        j_di = stc_j2_dip * Math.PI / 180
         Dim theta As Double = stc_tir_dipdir(ind) * Math.PI / 180
         Dim psi As Double = stc_tir_dip(ind) * Math.PI / 180
 
-        Return Math.Cos(psi) * Math.Sin(dip_b) * Math.Cos(theta - dir_a) - Math.Sin(psi) * Math.Cos(dip_b)
+        Return Math.Cos(psi) * Math.Sin(j_di) * Math.Cos(theta - j_dp) - Math.Sin(psi) * Math.Cos(j_di)
     End Function
 
     ''' <summary>
@@ -2945,24 +2943,22 @@ Public Module Module1_grc
     ''' Same as TiranteMtNa, for external force i.
     ''' </summary>
     Public Function ForzeMtNa(ByVal ind As Integer) As Double
-        Dim dir_a, dip_b As Double
-        dir_a = stc_j1_dipdir * Math.PI / 180
-        dip_b = stc_j1_dip * Math.PI / 180
+        Dim j_dp, j_di As Double
+        j_dp = stc_j1_dipdir * Math.PI / 180
+        j_di = stc_j1_dip * Math.PI / 180
         Dim theta As Double = stc_foe_dipdir(ind) * Math.PI / 180
         Dim psi As Double = stc_foe_dip(ind) * Math.PI / 180
 
-        Return Math.Cos(psi) * Math.Sin(dip_b) * Math.Cos(theta - dir_a) - Math.Sin(psi) * Math.Cos(dip_b)
+        Return Math.Cos(psi) * Math.Sin(j_di) * Math.Cos(theta - j_dp) - Math.Sin(psi) * Math.Cos(j_di)
     End Function
 
     Public Function ForzeMtNb(ByVal ind As Integer) As Double
-        Dim dir_a, dip_b As Double
-        dir_a = stc_j2_dipdir * Math.PI / 180
-        dip_b = stc_j2_dip * Math.PI / 180
+        Dim j_dp, j_di As Double
+        j_dp = stc_j2_dipdir * Math.PI / 180
+        j_di = stc_j2_dip * Math.PI / 180
         Dim theta As Double = stc_foe_dipdir(ind) * Math.PI / 180
         Dim psi As Double = stc_foe_dip(ind) * Math.PI / 180
-        Dim f As Double = stc_foe_int(ind)
-        f = f / 100000
-        Return Math.Cos(psi) * Math.Sin(dip_b) * Math.Cos(theta - dir_a) - Math.Sin(psi) * Math.Cos(dip_b)
+        Return Math.Cos(psi) * Math.Sin(j_di) * Math.Cos(theta - j_dp) - Math.Sin(psi) * Math.Cos(j_di)
     End Function
 
     Public Function ForzeMt5(ByVal ind As Integer, ByVal psi5 As Double, ByVal a5 As Double) As Double

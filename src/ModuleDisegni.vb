@@ -1,7 +1,7 @@
 ''' <summary>
-''' Stereonet drawings saved by the joint and Markland reports (ModuleTesti.3.vb). Each routine draws an
-''' equal-area (Schmidt) lower-hemisphere projection of the g_* joint data into a bitmap of the given size and
-''' saves it as PNG at the given path, replacing the file there.
+''' Stereonet drawings saved by the joint and Markland reports (ModuleTesti.SMRGiacitureMarkland.vb). Each
+''' routine draws an equal-area (Schmidt) lower-hemisphere projection of the g_* joint data into a bitmap of the
+''' given size and saves it as PNG at the given path, replacing the file there.
 ''' </summary>
 Module ModuleDisegni
 

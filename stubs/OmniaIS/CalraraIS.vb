@@ -4,8 +4,8 @@ Namespace CalraraIS
 
     ''' <summary>
     ''' The maker's logos and the drawing of an image centred in a rectangle, used by the report header
-    ''' (ModuleTesti.2.vb, DisegnaIntestazione). The callers dispose each logo after drawing it, so every call
-    ''' returns a new image.
+    ''' (ModuleTesti.RelazioneTotale.vb, DisegnaIntestazione). The callers dispose each logo after drawing it, so
+    ''' every call returns a new image.
     ''' </summary>
     Public Module LoghiCalrara
 

@@ -649,13 +649,13 @@ Partial Module ModuleTesti
 
             Dim nTrMax As Integer
             Dim nEvMax As Integer
-            Dim xxMax As Double
-            Dim xEMax As Integer
-            Dim zEMax As Integer
-            Dim EnergiaMax As Double
+            Dim dMax As Double
+            Dim nTrMin As Integer
+            Dim nEvMin As Integer
+            Dim dMin As Double
             ' TraiettoriaDmax fills its arguments by reference; nTrMax then selects the trajectory
             ' whose events are tabulated and drawn below.
-            cm_cin_rm.TraiettoriaDmax(nTrMax, nEvMax, xxMax, xEMax, zEMax, EnergiaMax)
+            cm_cin_rm.TraiettoriaDmax(nTrMax, nEvMax, dMax, nTrMin, nEvMin, dMin)
 
             elemP = New OmniaIS.RelEParagrafo(rl)
             elemP.Inserisci("")
@@ -1042,12 +1042,12 @@ Partial Module ModuleTesti
                 If cm_cin_rm.DatiTraiettorie.Traiettoria(n).NumeroEventi <= 1 Then
                     elemTabCel.Inserisci("0")
                 Else
-                    Dim i1, i2 As Double
-                    i1 = cm_cin_rm.DatiTraiettorie.Traiettoria(n).Evento(0).Punto.x
-                    i2 = cm_cin_rm.DatiTraiettorie.Traiettoria(n).Evento(cm_cin_rm.DatiTraiettorie.Traiettoria(n).NumeroEventi - 1).Punto.x
+                    Dim x0, x1 As Double
+                    x0 = cm_cin_rm.DatiTraiettorie.Traiettoria(n).Evento(0).Punto.x
+                    x1 = cm_cin_rm.DatiTraiettorie.Traiettoria(n).Evento(cm_cin_rm.DatiTraiettorie.Traiettoria(n).NumeroEventi - 1).Punto.x
                     ' The absolute value makes dx independent of the slope's direction: first x
                     ' 1000 and last x 4550 give 35.50 m.
-                    elemTabCel.Inserisci(String.Format("{0:N2}", Math.Abs(i2 - i1) / 100.0))
+                    elemTabCel.Inserisci(String.Format("{0:N2}", Math.Abs(x1 - x0) / 100.0))
                 End If
 
 

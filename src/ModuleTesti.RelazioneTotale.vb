@@ -88,8 +88,6 @@ Partial Module ModuleTesti
         fnt.Dispose()
         pn.Dispose()
 
-        pn = New Pen(Color.Black, 0.2)
-
         img = LogoCalraraPiccolo()
         DisegnaImmagineCentrata(g, img, rct_calrara)
         img.Dispose()
@@ -131,14 +129,12 @@ Partial Module ModuleTesti
         ' GetTempFileName gives a name ending in .tmp, so the image format cannot come from the
         ' extension and is passed as PNG below.
         Dim tmp_fn As String = IO.Path.GetTempFileName
-        Dim tmp_img As String
         Dim ptf As RelEParagrafo
         Dim tlt As RelETitolo
 
         ' The header image is built before the title, so it comes first in the report.
         SalvaDisegnoIntestazione(tmp_fn, 650)
-        tmp_img = tmp_fn
-        Dim ig As New RelEImmagine(tmp_img, RelImmagine.RelImgFormato.PNG, RelStileImm.RelDimImmagine.WidthSet, 17, 12, rl)
+        Dim ig As New RelEImmagine(tmp_fn, RelImmagine.RelImgFormato.PNG, RelStileImm.RelDimImmagine.WidthSet, 17, 12, rl)
 
         ' The English "Report" title is used only when rockfall is the only section and English is
         ' chosen. In that case the demo notice and the Italian introduction are skipped as well.

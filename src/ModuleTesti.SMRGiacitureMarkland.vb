@@ -1,8 +1,5 @@
 Imports System.IO
 Imports OmniaIS
-Imports OmniaIS.RelTabella
-Imports IS_Geotecnica
-Imports OmniaIS.IstgogUtils
 Imports System.Math
 Partial Module ModuleTesti
 

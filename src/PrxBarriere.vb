@@ -244,18 +244,18 @@ Friend Class PrxBarriere
             Cad.DisegnaSegmento(dis, seg, tr_rf, tr_fd, cm_col_bar, sts, opzd)
         End If
 
-        Dim im1 As Double, im2 As Double, iv1 As Double, iv2 As Double
+        Dim Xmx As Double, Xmi As Double, Zmx As Double, Zmi As Double
         ' Labels are drawn only when the name or the coordinates are requested.
         If m_dn Or m_dv Then
             Dim dt As Single
             Dim anom As String, ades As String
             Dim st_te As CadStileTesto
 
-            MassimiVers(im1, iv1, im2, iv2)
+            MassimiVers(Xmx, Zmx, Xmi, Zmi)
             ' The label height is the larger of the two differences from MassimiVers, divided by
             ' 150, then scaled by m_ct. For example, differences 300 and 120 with m_ct 0.5 give
             ' 300/150*0.5 = 1.
-            dt = Math.Max(im1 - im2, iv1 - iv2) / 150
+            dt = Math.Max(Xmx - Xmi, Zmx - Zmi) / 150
             ' The 0.01 floor keeps the text height positive when m_ct is zero or negative, or when
             ' both differences are zero.
             dt = Math.Max(m_ct * dt, 0.01F)
@@ -299,7 +299,7 @@ Friend Class PrxBarriere
             End If
             ' The label sits above vertex 1, raised by half the scaled text height, centred
             ' horizontally and bottom-aligned.
-            Cad.DisegnaTesto(dis, m_p.vertice(1).traslato(0, 0.5 * dt), ades, 0, New G2d.Allineamento(G2d.AllinOriz.Centro, G2d.AllinVert.Basso), _
+            Cad.DisegnaTesto(dis, m_p.Vertice(1).Traslato(0, 0.5 * dt), ades, 0, New G2d.Allineamento(G2d.AllinOriz.Centro, G2d.AllinVert.Basso), _
                     tr_rf, tr_fd, Color.Blue, st_te, opzd)
         End If
     End Sub
